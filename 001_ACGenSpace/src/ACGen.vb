@@ -93,8 +93,8 @@ Public Class ACGen
         strCurrentLayer = TALNOTIX.ThisDrawing.ActiveLayer.Name
 
 
-        ' The list must hold at least one element; an empty string first skips the prompt test.
-        If substrTestArray(0) = "" Then
+        ' An empty list, or an empty string first, skips the prompt test.
+        If substrTestArray.Count = 0 OrElse substrTestArray(0) = "" Then
         Else
             For intStartingpoint = 0 To substrTestArray.Count - 1
                 ' InStr matches any substring of the current layer name, so the user confirms each
@@ -171,7 +171,7 @@ Public Class ACGen
         strCurrentLayer = TALNOTIX.ThisDrawing.ActiveLayer.Name
 
 
-        If substrTestArray(0) = "" Then
+        If substrTestArray.Count = 0 OrElse substrTestArray(0) = "" Then
         Else
             For intStartingpoint = 0 To substrTestArray.Count - 1
                 If InStr(strCurrentLayer, substrTestArray(intStartingpoint)) > 0 Then

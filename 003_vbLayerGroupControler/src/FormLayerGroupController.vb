@@ -4,8 +4,8 @@
 ''' changes the drawing.
 ''' </summary>
 Public Class FormLayerGroupController
-    Private Shared objStrStringArray As List(Of String) = New List(Of String)
-    Private Shared objStrTestArray As List(Of String) = New List(Of String)
+    Private Shared objStrStringArray As AppendingStringList = New AppendingStringList
+    Private Shared objStrTestArray As AppendingStringList = New AppendingStringList
 
 
     Private Shared strLayoutToAdd As String
@@ -22,8 +22,8 @@ Public Class FormLayerGroupController
     Private Shared strCallingFunction As String
     Private Shared booOverrideSpaceDefault As Boolean
 
-    Private Shared strChangeListArray As List(Of String) = New List(Of String)
-    Private Shared strChangeXrefArray As List(Of String) = New List(Of String)
+    Private Shared strChangeListArray As AppendingStringList = New AppendingStringList
+    Private Shared strChangeXrefArray As AppendingStringList = New AppendingStringList
     Private Shared booGroupListExists As Boolean
     Private Shared booXrefListExists As Boolean
     Private Shared booShowString As Boolean
@@ -88,22 +88,22 @@ Public Class FormLayerGroupController
             strGroupControlCommand = value
         End Set
     End Property
-    Public Shared Property strStringArray() As List(Of String)
+    Public Shared Property strStringArray() As AppendingStringList
         Get
             Return objStrStringArray
         End Get
-        Set(ByVal value As List(Of String))
+        Set(ByVal value As AppendingStringList)
             objStrStringArray = value
         End Set
     End Property
     ''' <summary>
     ''' The getter returns by assigning to the property name, which in VB sets the return value.
     ''' </summary>
-    Public Shared Property StrTestArray() As List(Of String)
+    Public Shared Property StrTestArray() As AppendingStringList
         Get
             StrTestArray = objStrTestArray
         End Get
-        Set(ByVal value As List(Of String))
+        Set(ByVal value As AppendingStringList)
             objStrTestArray = value
         End Set
     End Property
@@ -155,19 +155,19 @@ Public Class FormLayerGroupController
             booOverrideSpaceDefault = value
         End Set
     End Property
-    Public Shared Property ChangeListArray() As List(Of String)
+    Public Shared Property ChangeListArray() As AppendingStringList
         Get
             Return strChangeListArray
         End Get
-        Set(ByVal value As List(Of String))
+        Set(ByVal value As AppendingStringList)
             strChangeListArray = value
         End Set
     End Property
-    Public Shared Property ChangeXrefArray() As List(Of String)
+    Public Shared Property ChangeXrefArray() As AppendingStringList
         Get
             Return strChangeXrefArray
         End Get
-        Set(ByVal value As List(Of String))
+        Set(ByVal value As AppendingStringList)
             strChangeXrefArray = value
         End Set
     End Property
@@ -227,10 +227,10 @@ Public Class FormLayerGroupController
     End Sub
 
     ''' <summary>
-    ''' Hides the form without setting GroupControlCommand, so that property keeps whatever value it
-    ''' last held.
+    ''' Clears GroupControlCommand and hides the form, so no layer command runs.
     ''' </summary>
     Private Sub CommandButton1_Click(sender As System.Object, e As System.EventArgs) Handles CommandButton1.Click
+        GroupControlCommand = ""
         Me.Hide()
     End Sub
 
@@ -577,4 +577,24 @@ Public Class FormLayerGroupController
         ' XrefToAdd keeps only the most recent selection.
         XrefToAdd = Me.XrefsInDwgList.Text
     End Sub
+End Class
+
+''' <summary>
+''' The pattern and change lists are written by index: setting the item at Count appends it, a
+''' lower index overwrites.
+''' </summary>
+Public Class AppendingStringList
+    Inherits List(Of String)
+    Default Public Shadows Property Item(ByVal index As Integer) As String
+        Get
+            Return MyBase.Item(index)
+        End Get
+        Set(ByVal value As String)
+            If index = Count Then
+                Add(value)
+            Else
+                MyBase.Item(index) = value
+            End If
+        End Set
+    End Property
 End Class

@@ -80,7 +80,7 @@ Class LayerGroupController
         Dim i As Integer
 
         If subXrefName = "" Then
-            For i = 0 To FormLayerGroupController.strStringArray.Count
+            For i = 0 To FormLayerGroupController.strStringArray.Count - 1
                 ' A keyword limits the xref part to xrefs whose names contain it. With keyword
                 ' "DEMO", the pattern "C-*DEMO*" adds "*DEMO*|C-*DEMO*,C-*DEMO*,".
                 If FormLayerGroupController.IsTfsKeyWord = True Then
@@ -104,7 +104,7 @@ Class LayerGroupController
         Else
             ' A named xref gets only its own prefix and no host-drawing entry. Xref "SITE" with
             ' "C-*ROAD*" adds "SITE|C-*ROAD*,".
-            For i = 0 To FormLayerGroupController.strStringArray.Count
+            For i = 0 To FormLayerGroupController.strStringArray.Count - 1
                 FormLayerGroupController.LayerString = FormLayerGroupController.LayerString & subXrefName & "|" & FormLayerGroupController.strStringArray.Item(i) & ","
             Next i
         End If
@@ -169,7 +169,7 @@ Class LayerGroupController
             Next
         Next j
 
-        LLF.Show()
+        LLF.ShowDialog()
         ChangeListCount = LLF.LayoutsToChangelist.Items.Count
 
         ' Repeats the tab-order walk, so layouts are changed in the order their tabs appear.
@@ -469,7 +469,7 @@ Class LayerGroupController
                 FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(0) = "ALGN"
                 FormLayerGroupController.StrTestArray.Item(1) = "ALIGN"
-                FormLayerGroupController.strStringArray.Item(2) = "ROAD-CNTR"
+                FormLayerGroupController.StrTestArray.Item(2) = "ROAD-CNTR"
 
 
             Case "ALIGN LABELS"
@@ -488,7 +488,7 @@ Class LayerGroupController
                 FormLayerGroupController.strStringArray.Item(0) = "C-BLDG*"
                 FormLayerGroupController.strStringArray.Item(1) = "C-BUILDING*"
                 FormLayerGroupController.strStringArray.Item(2) = "V-BLDG*"
-                FormLayerGroupController.strStringArray.Item(2) = "V-BUILDING*"
+                FormLayerGroupController.strStringArray.Item(3) = "V-BUILDING*"
 
                 FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(0) = "BLDG"
@@ -661,8 +661,6 @@ Class LayerGroupController
             Case "PROFILE"
                 FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
                 FormLayerGroupController.strStringArray.Item(0) = "C-PROF*"
-
-                FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
                 FormLayerGroupController.strStringArray.Item(1) = "C-PROFILE*"
 
                 FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
@@ -712,8 +710,7 @@ Class LayerGroupController
 
                 FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(0) = "SSWR"
-                FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
-                FormLayerGroupController.StrTestArray.Item(0) = "SAN"
+                FormLayerGroupController.StrTestArray.Item(1) = "SAN"
 
             Case "SURFACE"
                 FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
@@ -728,11 +725,8 @@ Class LayerGroupController
 
                 FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(0) = "TOPO"
-                FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(1) = "CONT"
-                FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(2) = "INTER"
-                FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(3) = "SURF"
 
             Case "TEXT"
@@ -744,7 +738,6 @@ Class LayerGroupController
 
                 FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(0) = "TEXT"
-                FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(1) = "TXT"
 
             Case "TOPO"
@@ -758,9 +751,7 @@ Class LayerGroupController
 
                 FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(0) = "TOPO"
-                FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(1) = "CONT"
-                FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(2) = "INTER"
 
             Case "UTILITY"
@@ -812,7 +803,6 @@ Class LayerGroupController
 
                 FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(0) = "COL"
-                FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(1) = "COLUMN"
 
             Case "DECK"
@@ -1002,12 +992,10 @@ Class LayerGroupController
                     BlockRec = trans.GetObject(XrefBlrf.BlockTableRecord, Acdb.OpenMode.ForRead)
                     BlrfODblRec = trans.GetObject(XrefBlrf.BlockTableRecord, Acdb.OpenMode.ForRead)
 
-                    Goofed = True
-
                     If Not Goofed Then
 
                         If BlrfODblRec.IsFromExternalReference = True Or BlrfODblRec.IsFromOverlayReference = True Then
-                            XrefName = TempBlock.Name
+                            XrefName = BlrfODblRec.Name
                             FLGC.XrefsInDwgList.Items.Add(XrefName)
                             XrefCount += 1
 
@@ -1034,7 +1022,7 @@ Class LayerGroupController
         FLGC.LayoutsToChangelist.ClearSelected()
 
         If FormLayerGroupController.GroupListExists = True Then
-            For i = 0 To FormLayerGroupController.ChangeListArray.Count
+            For i = 0 To FormLayerGroupController.ChangeListArray.Count - 1
                 FLGC.LayoutsToChangelist.Items.Add(FormLayerGroupController.ChangeListArray(i))
             Next
 
@@ -1056,7 +1044,7 @@ Class LayerGroupController
         FLGC.XREFsToChangeList.ClearSelected()
 
         If FormLayerGroupController.XrefListExists = True Then
-            For i = 0 To FormLayerGroupController.ChangeXrefArray.Count
+            For i = 0 To FormLayerGroupController.ChangeXrefArray.Count - 1
                 FLGC.XREFsToChangeList.Items.Add(FormLayerGroupController.ChangeXrefArray(i))
             Next
 
@@ -1105,23 +1093,23 @@ Class LayerGroupController
 
         If DesignFile = True Then
             FormLayerGroupController.ExcludeXrefs = True
-            FLGC.CheckBox1.Text = True
+            FLGC.CheckBox1.Checked = True
         Else
             FormLayerGroupController.ExcludeXrefs = False
-            FLGC.CheckBox1.Text = False
+            FLGC.CheckBox1.Checked = False
         End If
 
         ' Unless the user asked to keep their own choice, each run starts with model space only.
         If FormLayerGroupController.OverrideSpaceDefault = False Then
             FormLayerGroupController.AffectPaperSpace = False
             FormLayerGroupController.AffectModelSpace = True
-            FLGC.optionModel.Text = True
+            FLGC.optionModel.Checked = True
         Else
         End If
         If FormLayerGroupController.ShowString = False Then
-            FLGC.checkShowString.Text = False
+            FLGC.checkShowString.Checked = False
         Else
-            FLGC.checkShowString.Text = True
+            FLGC.checkShowString.Checked = True
         End If
 
     End Sub
@@ -1132,7 +1120,7 @@ Class LayerGroupController
     Private Sub InitializeLgcVariables()
 
         FormLayerGroupController.LayerString = ""
-        FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
+        FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
         FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
         DesignFile = False
         FormLayerGroupController.IsTfsKeyWord = False
@@ -1151,13 +1139,13 @@ Class LayerGroupController
     Private Sub ProcessLayerStrings()
         Dim i, j As Integer
 
-        If FLGC.Text = True Then
+        If FLGC.optionModel.Checked = True Then
             FormLayerGroupController.AffectModelSpace = True
             FormLayerGroupController.AffectPaperSpace = False
         Else
             ' The paper option alone limits the change to paper space. When neither option is set,
             ' both spaces are affected.
-            If FLGC.OptionPaper.Text = True Then
+            If FLGC.OptionPaper.Checked = True Then
                 FormLayerGroupController.AffectModelSpace = False
                 FormLayerGroupController.AffectPaperSpace = True
             Else
@@ -1166,6 +1154,9 @@ Class LayerGroupController
             End If
         End If
 
+        ' This run's choices replace the saved ones, which are written again below.
+        FormLayerGroupController.ChangeListArray.RemoveRange(0, FormLayerGroupController.ChangeListArray.Count)
+        FormLayerGroupController.ChangeXrefArray.RemoveRange(0, FormLayerGroupController.ChangeXrefArray.Count)
         ChangeXrefListCount = FLGC.XREFsToChangeList.Items.Count
 
         ' With no xref chosen, the loop still makes one pass, so the groups are added with the
@@ -1209,10 +1200,10 @@ Class LayerGroupController
                 ' this loop. Otherwise it is added once per xref pass further down. With "40" in
                 ' TbScale2Number the pattern is "C-*-40 SCALE"; with the box empty it is "C-*
                 ' SCALE".
-                If FLGC.CheckBoxScaleAsSuffixOnly.Text = True Then
-                    If FLGC.CheckScale2.Text = True Then
+                If FLGC.CheckBoxScaleAsSuffixOnly.Checked = True Then
+                    If FLGC.CheckScale2.Checked = True Then
 
-                        FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
+                        FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
                         FormLayerGroupController.strStringArray.Item(0) = "C-*"
                         ' TempItem held the group name until here and now takes the text box
                         ' value.
@@ -1236,10 +1227,10 @@ Class LayerGroupController
 
                 ' Follows the same placement rule as the scale suffix. The level pattern also ends
                 ' in " SCALE", so level "positive" gives "C-*-positive SCALE".
-                If FLGC.CheckBoxLevelAsSuffixOnly.Text = True Then
-                    If FLGC.CheckLevel.Text = True Then
+                If FLGC.CheckBoxLevelAsSuffixOnly.Checked = True Then
+                    If FLGC.CheckLevel.Checked = True Then
 
-                        FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
+                        FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
                         FormLayerGroupController.strStringArray.Item(0) = "C-*"
 
                         TempItem = FLGC.ComboBoxlevel.Text
@@ -1272,9 +1263,9 @@ Class LayerGroupController
             ' Each non-empty part is joined with a hyphen in the order level, number, type, and
             ' empty parts are left out. "positive", "20" and "grading" give
             ' "C-TEXT-SCALE-positive-20-grading".
-            If FLGC.CheckScale.Text = True Then
+            If FLGC.CheckScale.Checked = True Then
 
-                FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
+                FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
                 FormLayerGroupController.strStringArray.Item(0) = "C-TEXT-SCALE"
                 TempItem = FLGC.ComboBoxScaleLevel.Text
                 If TempItem = "" Then
@@ -1304,9 +1295,9 @@ Class LayerGroupController
             End If
 
             ' The revision value is joined with a space, not a hyphen, so "3" gives "TITLE-REV 3".
-            If FLGC.CheckRev.Text = True Then
+            If FLGC.CheckRev.Checked = True Then
 
-                FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
+                FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
                 FormLayerGroupController.strStringArray.Item(0) = "TITLE-REV"
                 TempItem = FLGC.TbRev.Text
                 If TempItem = "" Then
@@ -1322,9 +1313,9 @@ Class LayerGroupController
 
             ' Uses the same order as the scale pattern: level, number, type. For example,
             ' "C-TEXT-NORTH-negative-1-utility".
-            If FLGC.CheckNorth.Text = True Then
+            If FLGC.CheckNorth.Checked = True Then
 
-                FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
+                FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
                 FormLayerGroupController.strStringArray.Item(0) = "C-TEXT-NORTH"
                 TempItem = FLGC.ComboBoxNorthLevel.Text
                 If TempItem = "" Then
@@ -1356,9 +1347,9 @@ Class LayerGroupController
 
             ' Uses the same order again, after a base name that holds spaces. For example, "INDEX
             ' SHEET OUTLINE-positive-5-layout".
-            If FLGC.CheckIndexOutline.Text = True Then
+            If FLGC.CheckIndexOutline.Checked = True Then
 
-                FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
+                FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
                 FormLayerGroupController.strStringArray.Item(0) = "INDEX SHEET OUTLINE"
                 TempItem = FLGC.ComboBoxIndexLevel.Text
                 If TempItem = "" Then
@@ -1389,10 +1380,10 @@ Class LayerGroupController
             End If
 
 
-            If FLGC.CheckBoxScaleAsSuffixOnly.Text = False Then
-                If FLGC.CheckScale2.Text = True Then
+            If FLGC.CheckBoxScaleAsSuffixOnly.Checked = False Then
+                If FLGC.CheckScale2.Checked = True Then
 
-                    FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
+                    FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
                     FormLayerGroupController.strStringArray.Item(0) = "C-*"
                     TempItem = FLGC.TbScale2Number.Text
                     If TempItem = "" Then
@@ -1412,15 +1403,15 @@ Class LayerGroupController
 
             End If
 
-            If FLGC.CheckBoxLevelAsSuffixOnly.Text = False Then
-                If FLGC.CheckLevel.Text = True Then
+            If FLGC.CheckBoxLevelAsSuffixOnly.Checked = False Then
+                If FLGC.CheckLevel.Checked = True Then
 
-                    FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
+                    FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
 
                     TempItem = FLGC.ComboBoxlevel.Text
                     If TempItem = "" Then
                     Else
-                        FormLayerGroupController.strStringArray.Item(0) = FormLayerGroupController.strStringArray.Item(0) & TempItem
+                        FormLayerGroupController.strStringArray.Item(0) = TempItem
 
                     End If
 
@@ -1439,23 +1430,22 @@ Class LayerGroupController
 
     End Sub
     ''' <summary>
-    ''' Shows the dialog and builds the filter from it. LGFValid is set True before the first pass,
-    ''' so the loop repeats only if it is False again afterwards. When ShowString is on, FSR shows
-    ''' the finished filter and its length in characters.
+    ''' Shows the dialog and builds the filter from it. LGFValid is set True before each pass, so
+    ''' the loop repeats only if the String Report's Cancel sets it False. When ShowString is on,
+    ''' FSR shows the finished filter and its length in characters.
     ''' </summary>
     Private Sub UseLgcForms()
 
-        ' set form International Variables
-        FormLayerGroupController.LGFValid = True
-
         Do     ' Constrains repeats to completion
-            FLGC.Show()
+            ' set form International Variables
+            FormLayerGroupController.LGFValid = True
+            FLGC.ShowDialog()
             ProcessLayerStrings()                          ' use Forms Variables to create layer list string
             If FormLayerGroupController.ShowString = True Then
                 FSR.Label1.Text = FormLayerGroupController.LayerString
                 Dim NumberOfChars As Integer = Len(FormLayerGroupController.LayerString)
                 FSR.Label2.Text = "this string has " & NumberOfChars & " characters in it"
-                FSR.Show()
+                FSR.ShowDialog()
             End If
         Loop Until FormLayerGroupController.LGFValid = True
     End Sub
@@ -1518,14 +1508,14 @@ Class LayerGroupController
 
     End Sub
     ''' <summary>
-    ''' Releases the pattern lists once the layer command has run.
+    ''' Leaves fresh pattern lists for the next run once the layer command has run.
     ''' </summary>
     Private Sub CleanLgcVariables()
 
-        FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
+        FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
         FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
-        FormLayerGroupController.strStringArray = Nothing
-        FormLayerGroupController.StrTestArray = Nothing
+        FormLayerGroupController.strStringArray = New AppendingStringList
+        FormLayerGroupController.StrTestArray = New AppendingStringList
     End Sub
 
 End Class
