@@ -51,7 +51,9 @@ Public Class Dialogs
                                        Function(f) f.Visible AndAlso (f.Name = target.Key OrElse (target.Key = "MessageBox" AndAlso f.GetType().Name.Contains("MessageBox"))))
                                    If form Is Nothing Then Return
                                    Steps.Dequeue()
-                                   Seen.Add(form.Name & ":" & Find(Of Label)(form, "Label1")?.Text)
+                                   ' A message box draws its text itself: read it from the form's own field.
+                                   Dim text = If(Find(Of Label)(form, "Label1")?.Text, CStr(form.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(form)))
+                                   Seen.Add(target.Key & ":" & text)
                                    target.Value.Invoke(form)
                                End Sub
         timer.Start()
