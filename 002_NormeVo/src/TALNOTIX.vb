@@ -391,11 +391,8 @@ Public Class TALNOTIX
 
     End Function
 
-    ' This function creates a layer in a DWG file on disk. Will not write over exiting layer.
+    ' This function creates a layer in a DWG file on disk and saves the file. Will not write over exiting layer.
     Public Shared Function CreateLayerDB(ByVal dwgFileName As String, ByVal clName As String, ByVal clColor As Integer, Optional ByVal clPlotStyle As String = "normal", Optional ByVal clLineType As String = "Continuous", Optional ByVal clCurrent As Boolean = False) As Boolean
-
-        ' Boolean to verfy if we created the layer (True), or if it already exists (False)
-        Dim Layer As Boolean
 
         ' Create working database
         Dim acDB As Database
@@ -403,8 +400,22 @@ Public Class TALNOTIX
         ' no editor document owns this database.
         acDB = New Database(False, True)
 
-        ' Reading drawing
-        acDB.ReadDwgFile(dwgFileName, FileOpenMode.OpenForReadAndAllShare, False, "")
+        ' Reading drawing; OpenForReadAndWriteNoShare lets SaveAs write back to the same file.
+        acDB.ReadDwgFile(dwgFileName, FileOpenMode.OpenForReadAndWriteNoShare, False, "")
+
+        Dim Layer As Boolean = CreateLayerDB(acDB, clName, clColor, clPlotStyle, clLineType, clCurrent)
+        acDB.SaveAs(acDB.Filename, True, DwgVersion.AC1024, acDB.SecurityParameters)
+        acDB.Dispose()
+
+        Return Layer
+
+    End Function
+
+    ' This function creates a layer in a side database. Will not write over exiting layer.
+    Public Shared Function CreateLayerDB(ByVal acDB As Database, ByVal clName As String, ByVal clColor As Integer, Optional ByVal clPlotStyle As String = "normal", Optional ByVal clLineType As String = "Continuous", Optional ByVal clCurrent As Boolean = False) As Boolean
+
+        ' Boolean to verfy if we created the layer (True), or if it already exists (False)
+        Dim Layer As Boolean
 
         ' Tranaction manager
         Using Tr As Transaction = acDB.TransactionManager.StartTransaction()
@@ -482,10 +493,10 @@ Public Class TALNOTIX
 
         ' Establish database
         Dim acDB As Database
-        ' This database is built the same way as in CreateLayerDB and is separate from the one
-        ' CreateLayerDB opens.
+        ' This database is built the same way as in CreateLayerDB; a missing layer is made in it
+        ' below, so the change and the new layer are saved together.
         acDB = New Database(False, True)
-        acDB.ReadDwgFile(dwgFileName, FileOpenMode.OpenForReadAndAllShare, False, "")
+        acDB.ReadDwgFile(dwgFileName, FileOpenMode.OpenForReadAndWriteNoShare, False, "")
 
         ' Layer table
         Dim acLayerTable As LayerTable
@@ -529,7 +540,7 @@ Public Class TALNOTIX
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
                 ' We need to add layer
-                CreateLayerDB(dwgFileName, LayerName, 7, "normal", "Continuous", False)
+                CreateLayerDB(acDB, LayerName, 7, "normal", "Continuous", False)
 
                 ' Get current layer table.
                 acLayerTable = Tr.GetObject(acDB.LayerTableId, OpenMode.ForRead, False)
@@ -547,6 +558,9 @@ Public Class TALNOTIX
 
         End Using
 
+        ' Write the change back to the file.
+        acDB.SaveAs(acDB.Filename, True, DwgVersion.AC1024, acDB.SecurityParameters)
+
         ' Return value
         Return func
 
@@ -561,7 +575,7 @@ Public Class TALNOTIX
         ' Establish database
         Dim acDB As Database
         acDB = New Database(False, True)
-        acDB.ReadDwgFile(dwgFileName, FileOpenMode.OpenForReadAndAllShare, False, "")
+        acDB.ReadDwgFile(dwgFileName, FileOpenMode.OpenForReadAndWriteNoShare, False, "")
 
         ' Layer table and Record
         Dim acLayerTable As LayerTable
@@ -600,7 +614,7 @@ Public Class TALNOTIX
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
                 ' We need to add layer
-                CreateLayerDB(dwgFileName, LayerName, 7, "normal", "Continuous", False)
+                CreateLayerDB(acDB, LayerName, 7, "normal", "Continuous", False)
 
                 ' Get current layer table.
                 acLayerTable = Tr.GetObject(acDB.LayerTableId, OpenMode.ForRead, False)
@@ -623,6 +637,9 @@ Public Class TALNOTIX
 
         End Using
 
+        ' Write the change back to the file.
+        acDB.SaveAs(acDB.Filename, True, DwgVersion.AC1024, acDB.SecurityParameters)
+
         'dispose database
         acDB.Dispose()
 
@@ -640,7 +657,7 @@ Public Class TALNOTIX
         ' Establish database
         Dim acDB As Database
         acDB = New Database(False, True)
-        acDB.ReadDwgFile(dwgFileName, FileOpenMode.OpenForReadAndAllShare, False, "")
+        acDB.ReadDwgFile(dwgFileName, FileOpenMode.OpenForReadAndWriteNoShare, False, "")
 
         ' Layer table and Record
         Dim acLayerTable As LayerTable
@@ -678,7 +695,7 @@ Public Class TALNOTIX
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
                 ' We need to add layer
-                CreateLayerDB(dwgFileName, LayerName, 7, "normal", "Continuous", False)
+                CreateLayerDB(acDB, LayerName, 7, "normal", "Continuous", False)
 
                 ' Get current layer table.
                 acLayerTable = Tr.GetObject(acDB.LayerTableId, OpenMode.ForRead, False)
@@ -701,6 +718,9 @@ Public Class TALNOTIX
 
         End Using
 
+        ' Write the change back to the file.
+        acDB.SaveAs(acDB.Filename, True, DwgVersion.AC1024, acDB.SecurityParameters)
+
         'dispose database
         acDB.Dispose()
 
@@ -721,10 +741,14 @@ Public Class TALNOTIX
         Dim AutoCADLayoutManger As Autodesk.AutoCAD.DatabaseServices.LayoutManager
 
         CurrentLayout = Nothing
+        ' LayoutManager.Current speaks for the working database, so the file's database is made the
+        ' working one while its current layout is read, then the open drawing's is put back.
+        Dim OpenDrawingDB As Database = HostApplicationServices.WorkingDatabase
         Using Tr As Transaction = acDB.TransactionManager.StartTransaction()
 
             Try
 
+                HostApplicationServices.WorkingDatabase = acDB
                 AutoCADLayoutManger = LayoutManager.Current
                 CurrentLayout = Tr.GetObject(AutoCADLayoutManger.GetLayoutId _
                 (AutoCADLayoutManger.CurrentLayout), OpenMode.ForRead)
@@ -737,6 +761,7 @@ Public Class TALNOTIX
 
             Finally
 
+                HostApplicationServices.WorkingDatabase = OpenDrawingDB
                 Tr.Dispose()
 
             End Try
@@ -1210,9 +1235,9 @@ Public Class TALNOTIX
 
         ' Set the filter to text OR mtext
         aFilters.SetValue(New TypedValue(DxfCode.Operator, "<OR"), 0)
-        aFilters.SetValue(New TypedValue(DxfCode.Start, "AcDbText"), 1)
-        aFilters.SetValue(New TypedValue(DxfCode.Start, "AcDbMtext"), 2)
-        aFilters.SetValue(New TypedValue(DxfCode.Start, "AcDbMtext"), 3)
+        aFilters.SetValue(New TypedValue(DxfCode.Start, "TEXT"), 1)
+        aFilters.SetValue(New TypedValue(DxfCode.Start, "MTEXT"), 2)
+        aFilters.SetValue(New TypedValue(DxfCode.Start, "MTEXT"), 3)
         aFilters.SetValue(New TypedValue(DxfCode.Operator, "OR>"), 4)
 
         ' Set the selection filter to our array.
