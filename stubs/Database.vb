@@ -73,9 +73,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         Private Shared Function F(pt As Point3d) As String
             Return Num(pt.X) & "," & Num(pt.Y) & "," & Num(pt.Z)
         End Function
-        Private Shared Function Num(value As Double) As String
-            Return value.ToString("R", CultureInfo.InvariantCulture)
-        End Function
         Private Function Block(name As String) As BlockTableRecord
             Return CType(BlockTableObj(name).GetObject(OpenMode.ForRead), BlockTableRecord)
         End Function
