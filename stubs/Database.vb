@@ -70,6 +70,10 @@ Namespace Autodesk.AutoCAD.DatabaseServices
             Dim v = Array.ConvertAll(text.Split(","c), Function(t) Double.Parse(t, CultureInfo.InvariantCulture))
             Return New Point3d(v(0), v(1), If(v.Length > 2, v(2), 0))
         End Function
+        ''' <summary>Vertices are points split by spaces.</summary>
+        Private Shared Function Points(text As String) As IEnumerable(Of Point3d)
+            Return text.Split({" "c}, StringSplitOptions.RemoveEmptyEntries).Select(AddressOf P3)
+        End Function
         Private Shared Function F(pt As Point3d) As String
             Return Num(pt.X) & "," & Num(pt.Y) & "," & Num(pt.Z)
         End Function
@@ -123,16 +127,11 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                     ent = New Circle With {.Center = P3(f(4)), .Radius = Double.Parse(f(5), CultureInfo.InvariantCulture)}
                 Case "LWPOLYLINE"
                     Dim pl As New Polyline With {.Closed = f(4) = "1"}
-                    For Each v In f(5).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
-                        Dim pt = P3(v)
-                        pl.Vertices.Add(New Point2d(pt.X, pt.Y))
-                    Next
+                    pl.Vertices.AddRange(Points(f(5)).Select(Function(pt) New Point2d(pt.X, pt.Y)))
                     ent = pl
                 Case "POLYLINE"
                     Dim pl As New Polyline3d With {.Closed = f(4) = "1"}
-                    For Each v In f(5).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
-                        pl.Vertices.Add(P3(v))
-                    Next
+                    pl.Vertices.AddRange(Points(f(5)))
                     ent = pl
                 Case "TEXT", "MTEXT"
                     ent = If(f(0) = "TEXT", New DBText, New MText)
@@ -140,8 +139,9 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                     CType(ent, DBText).TextString = f(5)
                 Case "INSERT"
                     Dim btrId = BlockTableObj(f(4))
+                    Dim scale = P3(f(6))
                     ent = New BlockReference With {.BlockTableRecord = btrId, .Position = P3(f(5)),
-                        .ScaleFactors = New Scale3d(P3(f(6)).X, P3(f(6)).Y, P3(f(6)).Z),
+                        .ScaleFactors = New Scale3d(scale.X, scale.Y, scale.Z),
                         .Rotation = Double.Parse(f(7), CultureInfo.InvariantCulture),
                         .DynamicBlockTableRecord = If(f(8) = "", btrId, BlockTableObj(f(8)))}
                 Case "VIEWPORT"
