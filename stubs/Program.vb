@@ -71,6 +71,8 @@ Namespace AcadStandIn
                 Catch ex As System.Exception
                     Console.WriteLine("; error: " & ex.Message)
                 End Try
+                ' Lets the window messages run, so the dialogs the command closed leave the screen.
+                System.Windows.Forms.Application.DoEvents()
             Loop
             Console.WriteLine()
             Return 0

@@ -39,9 +39,15 @@ Public Class LayerGroupControllerTests
     Public Sub A_chosen_xref_names_the_layers_of_that_xref_only()
         Dim h As New Host
         Dim listed As Object() = Nothing
+        LKK(h, New Dialogs().Then(Dialog, Sub(f)
+                                              Choose(f, {"ROAD"})
+                                              Dialogs.Press(f, "CommandButton8")
+                                          End Sub))
+        ' The run before chose no xref, so SITE is the only xref of this run.
         Dim output = LKK(h, New Dialogs().Then(Dialog, Sub(f)
                                                            listed = Dialogs.Find(Of ListBox)(f, "XrefsInDwgList").Items.Cast(Of Object).ToArray()
-                                                           Choose(f, {"ROAD"}, {"SITE"})
+                                                           Dialogs.Pick(f, "XrefsInDwgList", "SITE")
+                                                           Dialogs.Press(f, "cbXrefMove")
                                                            Dialogs.Press(f, "CommandButton8")
                                                        End Sub))
         Assert.Equal({"SITE"}, listed)
@@ -111,27 +117,34 @@ Public Class LayerGroupControllerTests
                                         Dialogs.Press(f, "CommandButton2")
                                     End Sub)
         Dim output = LKK(h, d)
+        Dim cancelled = LKK(h, New Dialogs().Click(Dialog, "CommandButton14").Click("LayerLayoutForm", "CommandButton1"))
         Assert.Equal({"Plan", "Profile"}, listed)
         Dim freeze = "VPLAYER⏎F⏎C-*TOPO*,C-*CONT*,C-*INTER*,V-*TOPO*,V-*CONT*,V-*INTER*,⏎C⏎⏎" & vbLf
         Assert.Equal(String.Concat(Enumerable.Repeat(freeze, 4)), output)
+        Assert.Equal("", cancelled)
+        Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(f) f.Visible AndAlso f.Name = Dialog)
         Assert.Equal("Model", TALNOTIX.ThisDrawing.ActiveLayout.LayoutName)
     End Sub
 
     <Fact>
-    Public Sub Cancel_sends_nothing_and_a_second_run_restores_the_groups()
+    Public Sub Closing_or_Cancel_sends_nothing_and_a_second_run_restores_the_groups()
         Dim h As New Host
-        Dim restored As Object() = Nothing
+        Dim restored As Object() = Nothing, levels As Object() = Nothing
         Dim first = LKK(h, New Dialogs().Then(Dialog, Sub(f)
                                                           Choose(f, {"STORM", "WATER"})
                                                           Dialogs.Press(f, "CommandButton9")
                                                       End Sub))
+        Dim closed = LKK(h, New Dialogs().Then(Dialog, Sub(f) f.Close()))
         Dim cancelled = LKK(h, New Dialogs().Click(Dialog, "CANCEL"))
         Dim second = LKK(h, New Dialogs().Then(Dialog, Sub(f)
                                                            restored = Dialogs.Find(Of ListBox)(f, "LayoutsToChangelist").Items.Cast(Of Object).ToArray()
+                                                           levels = Dialogs.Find(Of ComboBox)(f, "ComboBoxScaleLevel").Items.Cast(Of Object).ToArray()
                                                            Dialogs.Press(f, "CommandButton9")
                                                        End Sub))
+        Assert.Equal("", closed)
         Assert.Equal("", cancelled)
         Assert.Equal({"STORM", "WATER"}, restored)
+        Assert.Equal({"mini", "positive", "negative"}, levels)
         Assert.Equal(first, second)
         Assert.StartsWith("-layer⏎freeze⏎*|C-*STRM*,C-*STRM*,", first)
     End Sub

@@ -392,6 +392,9 @@ Class LayerGroupController
         FLGC.ComboBoxScaleType.Items.Add("grading & layout")
         FLGC.ComboBoxScaleType.Items.Add("grading & utility")
         FLGC.ComboBoxScaleType.Items.Add("layout & utility")
+        For i = FLGC.ComboBoxScaleLevel.Items.Count - 1 To 0 Step -1
+            FLGC.ComboBoxScaleLevel.Items.RemoveAt(i)
+        Next i
         FLGC.ComboBoxScaleLevel.Items.Add("mini")
         FLGC.ComboBoxScaleLevel.Items.Add("positive")
         FLGC.ComboBoxScaleLevel.Items.Add("negative")
@@ -405,6 +408,9 @@ Class LayerGroupController
         FLGC.ComboBoxNorthType.Items.Add("grading & layout")
         FLGC.ComboBoxNorthType.Items.Add("grading & utility")
         FLGC.ComboBoxNorthType.Items.Add("layout & utility")
+        For i = FLGC.ComboBoxNorthLevel.Items.Count - 1 To 0 Step -1
+            FLGC.ComboBoxNorthLevel.Items.RemoveAt(i)
+        Next i
         FLGC.ComboBoxNorthLevel.Items.Add("positive")
         FLGC.ComboBoxNorthLevel.Items.Add("negative")
 
@@ -417,6 +423,9 @@ Class LayerGroupController
         FLGC.ComboBoxIndexType.Items.Add("grading & layout")
         FLGC.ComboBoxIndexType.Items.Add("grading & utility")
         FLGC.ComboBoxIndexType.Items.Add("layout & utility")
+        For i = FLGC.ComboBoxIndexLevel.Items.Count - 1 To 0 Step -1
+            FLGC.ComboBoxIndexLevel.Items.RemoveAt(i)
+        Next i
         FLGC.ComboBoxIndexLevel.Items.Add("positive")
         FLGC.ComboBoxIndexLevel.Items.Add("negative")
 
@@ -1176,8 +1185,8 @@ Class LayerGroupController
             Err.Clear()
 
             ' Saved so CreateXrefChangeList can restore this selection the next time the command
-            ' runs.
-            FormLayerGroupController.ChangeXrefArray.Item(j) = XrefName
+            ' runs. The pass with no xref saves nothing.
+            If XrefName <> "" Then FormLayerGroupController.ChangeXrefArray.Item(j) = XrefName
             FormLayerGroupController.XrefListExists = True
 
             ChangeListCount = FLGC.LayoutsToChangelist.Items.Count
@@ -1430,15 +1439,17 @@ Class LayerGroupController
 
     End Sub
     ''' <summary>
-    ''' Shows the dialog and builds the filter from it. LGFValid is set True before each pass, so
-    ''' the loop repeats only if the String Report's Cancel sets it False. When ShowString is on,
-    ''' FSR shows the finished filter and its length in characters.
+    ''' Shows the dialog and builds the filter from it. LGFValid is set True and the command cleared
+    ''' before each pass, so closing the dialog runs nothing and the loop repeats only if the String
+    ''' Report's Cancel sets it False. When ShowString is on, FSR shows the finished filter and its
+    ''' length in characters.
     ''' </summary>
     Private Sub UseLgcForms()
 
         Do     ' Constrains repeats to completion
             ' set form International Variables
             FormLayerGroupController.LGFValid = True
+            FormLayerGroupController.GroupControlCommand = ""
             FLGC.ShowDialog()
             ProcessLayerStrings()                          ' use Forms Variables to create layer list string
             If FormLayerGroupController.ShowString = True Then

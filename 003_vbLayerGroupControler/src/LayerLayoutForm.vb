@@ -1,10 +1,6 @@
 Public Class LayerLayoutForm
     Public LayoutToAdd As String
     Public LayoutToRemove As String
-    ''' <summary>
-    ''' Cancel shows this form's own controller instance, created along with the form.
-    ''' </summary>
-    Dim FLGC As New FormLayerGroupController
     Private Sub LayerLayoutForm_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
     End Sub
@@ -14,15 +10,9 @@ Public Class LayerLayoutForm
     End Sub
 
     Private Sub CommandButton1_Click(sender As Object, e As EventArgs) Handles CommandButton1.Click
+        ' Cancel empties the change list, so the caller visits no layout.
+        LayoutsToChangelist.Items.Clear()
         Me.Hide()
-        ' Only a GROUP caller gets the controller reopened; OBJECT just hides this form.
-        Dim cf = FormLayerGroupController.CallingFunction
-        Select Case cf
-            Case "GROUP"
-                FLGC.Show()
-            Case "OBJECT"
-
-        End Select
     End Sub
 
     Private Sub CommandButton6_Click(sender As Object, e As EventArgs) Handles CommandButton6.Click
