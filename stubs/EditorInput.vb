@@ -182,11 +182,12 @@ Namespace Autodesk.AutoCAD.EditorInput
             Doc.AcadDocument.MSpace = False
         End Sub
 
-        ''' <summary>A typed keyword gives Keyword; a number must be whole for integers and is
-        ''' asked again while zero or negative are refused.</summary>
+        ''' <summary>A typed keyword, or Enter where a default keyword is named, gives Keyword; a
+        ''' number must be whole for integers and is asked again while zero or negative are refused.</summary>
         Private Shared Sub AskNumber(options As PromptNumericalOptions, whole As Boolean, result As PromptResult, ByRef value As Double)
             Do
                 Dim line = Ask(options.Message, options.Keywords)
+                If line = "" AndAlso options.Keywords.Default IsNot Nothing Then line = options.Keywords.Default
                 If Ended(line, options.AllowNone, result) Then Return
                 Dim keyword = options.Keywords.Match(line)
                 If keyword IsNot Nothing Then

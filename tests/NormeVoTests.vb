@@ -83,11 +83,11 @@ Public Class SelectionTests
     Public Sub Each_selection_helper_keeps_its_own_types()
         Dim h As New Host
         Dim picked As New List(Of String())
-        h.Run("ALL" & vbLf & "ALL" & vbLf & "ALL" & vbLf & "ALL" & vbLf & "62 65 64" & vbLf,
+        h.Run("ALL" & vbLf & "ALL" & vbLf & "ALL" & vbLf & "ALL" & vbLf & "62 65 64" & vbLf & "ALL" & vbLf,
               Sub()
                   For Each pick In New Func(Of Boolean)() {Function() TALNOTIX.SsGetStuff("Pick:"), AddressOf TALNOTIX.SsGetLwPlines,
                                                             AddressOf TALNOTIX.SsGetLwPlinesOr3dPolylines, Function() TALNOTIX.SsGetBlockRefs("Blocks:"),
-                                                            Function() TALNOTIX.SsGetOneText("Text:")}
+                                                            Function() TALNOTIX.SsGetOneText("Text:"), Function() TALNOTIX.SsGetStuff("Pick:")}
                       Assert.True(pick())
                       picked.Add(HandlesOf(TALNOTIX.ssResult))
                   Next
@@ -97,6 +97,7 @@ Public Class SelectionTests
         Assert.Equal({"62", "63"}, picked(2))
         Assert.Equal({"66", "67", "68"}, picked(3))
         Assert.Equal({"65"}, picked(4))
+        Assert.Equal(16, picked(5).Length)
     End Sub
 
     <Fact>
@@ -133,7 +134,7 @@ Public Class PromptTests
                                                                         got.Add(TALNOTIX.iResult)
                                                                     Next
                                                                 End Sub)
-        Assert.Equal({7, 12, 0}, got)
+        Assert.Equal({7, 12, 12}, got)
     End Sub
 
     <Fact>

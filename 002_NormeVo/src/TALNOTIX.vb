@@ -18,8 +18,9 @@ Public Class TALNOTIX
     Private Shared UseThisSelectionResult As PromptSelectionResult
     Private Shared UseThisSelectionOption As PromptSelectionOptions = Nothing
     ''' <summary>
-    ''' One options object serves every selection prompt. MessageForAdding, AllowDuplicates and
-    ''' SingleOnly carry over from the previous call unless the caller sets them again.
+    ''' One options object serves every selection prompt. MessageForAdding and AllowDuplicates
+    ''' carry over from the previous call unless the caller sets them again; SsGetOneText sets
+    ''' SingleOnly back once it has its pick.
     ''' </summary>
     Private Shared SelOpts As New PromptSelectionOptions()
     Private Shared LtErrorMsg As String
@@ -1252,6 +1253,7 @@ Public Class TALNOTIX
 
         ' Get the selected objects.
         Dim SelSet As PromptSelectionResult = Ed.GetSelection(SelOpts, sFilter)
+        SelOpts.SingleOnly = False
 
         ' Verify the request was not cancelled or whatnot.
         If SelSet.Status <> PromptStatus.OK Then
