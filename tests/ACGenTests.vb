@@ -62,10 +62,12 @@ Public Class ACGenLayerTests
     Public Sub LAYFrz_refuses_the_current_layer_and_freezes_another()
         Dim h As New Host
         Dim d = New Dialogs().Click("MessageBox", "OK")
+        Dim results As New List(Of Boolean)
         Dim output = Sent(h, Sub()
-                                 ACGen.LAYFrz("0", NoTest)
-                                 ACGen.LAYFrz("C-*ROAD*", NoTest)
+                                 results.Add(ACGen.LAYFrz("0", NoTest))
+                                 results.Add(ACGen.LAYFrz("C-*ROAD*", NoTest))
                              End Sub, d)
+        Assert.Equal({False, True}, results)
         Assert.Equal({"MessageBox:can't freeze the current layer"}, d.Seen)
         Assert.Equal("-layer⏎freeze⏎C-*ROAD*⏎⏎" & vbLf, output)
     End Sub

@@ -204,7 +204,7 @@ Public Class ACGen
 
             Else
                 TALNOTIX.ThisDrawing.SendCommand("-layer" & vbCr & "freeze" & vbCr & substrLayerName & vbCr & vbCr)
-                booValidRet = False
+                booValidRet = True
             End If
         Else
 
@@ -225,13 +225,15 @@ Public Class ACGen
     Public Shared Function LAYSET(ByVal substrLayerName As String) As Boolean
 
         LAYSET = False
+        ' The document's layer object, which is not a LayerTableRecord.
+        Dim objLayer As Object = Nothing
 
         ' Lookup errors are suppressed, so a missing name yields False instead of an exception.
         On Error Resume Next
 
-        ltrLayer = TALNOTIX.ThisDrawing.Layers.Item(substrLayerName)
+        objLayer = TALNOTIX.ThisDrawing.Layers.Item(substrLayerName)
 
-        If ltrLayer Is Nothing Then
+        If objLayer Is Nothing Then
             LAYSET = False
         Else
             TALNOTIX.ThisDrawing.ActiveLayer = TALNOTIX.ThisDrawing.Layers.Item(substrLayerName)
@@ -239,7 +241,7 @@ Public Class ACGen
         End If
 
         'set variables to nothing to release them
-        ltrLayer = Nothing
+        objLayer = Nothing
 
         'blank off the error object
         Err.Clear()
