@@ -123,6 +123,12 @@ Namespace Autodesk.AutoCAD.DatabaseServices
                 Return Db
             End Get
         End Property
+        ''' <summary>The object as the COM side sees it: in the stand-in, the object itself.</summary>
+        Public ReadOnly Property AcadObject As Object
+            Get
+                Return Me
+            End Get
+        End Property
         ''' <summary>The class name as the COM side reports it, e.g. AcDbViewport.</summary>
         Public ReadOnly Property ObjectName As String
             Get

@@ -3,7 +3,6 @@
 Imports System.Globalization
 Imports Autodesk.AutoCAD.DatabaseServices
 Imports Autodesk.AutoCAD.Geometry
-Imports Autodesk.AutoCAD.Interop.Common
 
 Namespace Autodesk.AutoCAD.EditorInput
 
@@ -114,9 +113,8 @@ Namespace Autodesk.AutoCAD.EditorInput
         Public Property Value As SelectionSet
     End Class
 
-    ''' <summary>A picked set; the COM side sees it as an object too.</summary>
+    ''' <summary>A picked set.</summary>
     Public Class SelectionSet
-        Implements AcadObject
         Private ReadOnly Ids As ObjectId()
         Friend Sub New(ids As ObjectId())
             Me.Ids = ids
@@ -187,7 +185,7 @@ Namespace Autodesk.AutoCAD.EditorInput
         Private Shared Sub AskNumber(options As PromptNumericalOptions, whole As Boolean, result As PromptResult, ByRef value As Double)
             Do
                 Dim line = Ask(options.Message, options.Keywords)
-                If line = "" AndAlso options.Keywords.Default IsNot Nothing Then line = options.Keywords.Default
+                If line IsNot Nothing AndAlso line = "" AndAlso options.Keywords.Default IsNot Nothing Then line = options.Keywords.Default
                 If Ended(line, options.AllowNone, result) Then Return
                 Dim keyword = options.Keywords.Match(line)
                 If keyword IsNot Nothing Then

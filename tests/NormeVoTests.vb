@@ -125,7 +125,7 @@ End Class
 
 Public Class PromptTests
     <Fact>
-    Public Sub GetIntFromUser_takes_a_number_the_default_keyword_or_Enter()
+    Public Sub GetIntFromUser_takes_a_number_the_default_keyword_or_Enter_and_a_cancel_keeps_it()
         Dim h As New Host
         Dim got As New List(Of Integer)
         h.Run("0" & vbLf & "7" & vbLf & "12" & vbLf & vbLf, Sub()
@@ -133,12 +133,14 @@ Public Class PromptTests
                                                                         Assert.True(TALNOTIX.GetIntFromUser("Size", 12))
                                                                         got.Add(TALNOTIX.iResult)
                                                                     Next
+                                                                    Assert.False(TALNOTIX.GetIntFromUser("Size", 5))
+                                                                    got.Add(TALNOTIX.iResult)
                                                                 End Sub)
-        Assert.Equal({7, 12, 12}, got)
+        Assert.Equal({7, 12, 12, 12}, got)
     End Sub
 
     <Fact>
-    Public Sub GetDblFromUser_takes_a_negative_number_and_the_default()
+    Public Sub GetDblFromUser_takes_a_negative_number_and_the_default_and_a_cancel_keeps_it()
         Dim h As New Host
         Dim got As New List(Of Double)
         h.Run("-1.25" & vbLf & CStr(2.5) & vbLf, Sub()
@@ -146,8 +148,10 @@ Public Class PromptTests
                                                          Assert.True(TALNOTIX.GetDblFromUser("Length", 2.5))
                                                          got.Add(TALNOTIX.dResult)
                                                      Next
+                                                     Assert.False(TALNOTIX.GetDblFromUser("Length", 9))
+                                                     got.Add(TALNOTIX.dResult)
                                                  End Sub)
-        Assert.Equal({-1.25, 2.5}, got)
+        Assert.Equal({-1.25, 2.5, 2.5}, got)
     End Sub
 
     <Fact>
@@ -218,13 +222,16 @@ Public Class LayerTests
     End Sub
 
     <Fact>
-    Public Sub ChangeXrefPathWithoutOpeningDWG_repoints_the_xref_and_moves_its_file()
+    Public Sub ChangeXrefPathWithoutOpeningDWG_repoints_the_xref_and_moves_its_file_or_neither()
         Dim h As New Host
         Dim oldDirectory = Environment.CurrentDirectory
         Try
             Environment.CurrentDirectory = h.Folder
-            IO.File.Copy(h.DrawingFile, "C:\Test\XrefHost.dwg")
             IO.File.WriteAllText("C:\Test\XrefDrawing.dwg", "")
+            ' With no host drawing to repoint, the xref file stays where it is.
+            Assert.Throws(Of Autodesk.AutoCAD.Runtime.Exception)(Sub() Call New TALNOTIX().ChangeXrefPathWithoutOpeningDWG())
+            Assert.True(IO.File.Exists("C:\Test\XrefDrawing.dwg"))
+            IO.File.Copy(h.DrawingFile, "C:\Test\XrefHost.dwg")
             Call New TALNOTIX().ChangeXrefPathWithoutOpeningDWG()
             Dim site = CType(CType(ReadBack("C:\Test\XrefHost.dwg").BlockTableId.GetObject(OpenMode.ForRead), BlockTable)("SITE").GetObject(OpenMode.ForRead), BlockTableRecord)
             Assert.Equal("C:\Test\NewLocation\XrefDrawing.dwg", site.PathName)

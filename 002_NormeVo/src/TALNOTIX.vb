@@ -95,11 +95,11 @@ Public Class TALNOTIX
     End Property
 
     ' ACAD Slect set
-    Public Shared Property ObjSelectionSet() As Autodesk.AutoCAD.Interop.Common.AcadObject
+    Public Shared Property ObjSelectionSet() As SelectionSet
         Get
             ObjSelectionSet = acSelSet
         End Get
-        Set(ByVal acssResult As Autodesk.AutoCAD.Interop.Common.AcadObject)
+        Set(ByVal acssResult As SelectionSet)
             acSelSet = acssResult
         End Set
     End Property
@@ -285,7 +285,8 @@ Public Class TALNOTIX
                 Dim CirEnt As Entity = Tr.GetObject _
                 (PromptResult.ObjectId, OpenMode.ForRead)
 
-                Dim acCircleResult = CirEnt
+                ' AcadObject is the entity's COM object, which the AcadCircle result holds.
+                Dim acCircleResult = CirEnt.AcadObject
 
                 accirResult = acCircleResult
 
@@ -372,9 +373,6 @@ Public Class TALNOTIX
                 ' transaction can track and commit it.
                 Tr.AddNewlyCreatedDBObject(ltr, True)
 
-                ' Commit is reached only when a layer was created. The existing-layer path ends
-                ' the Using without Commit, and nothing was written on that path.
-                Tr.Commit()
                 ' Set our boolean to true.
                 Layer = True
             Else
@@ -384,6 +382,9 @@ Public Class TALNOTIX
 
             ' This runs on both paths, so an existing layer is made current too.
             If clCurrent Then Db.Clayer = Lt.Item(clName)
+
+            ' Committed once the layer table is no longer read, on both paths.
+            Tr.Commit()
 
         End Using
 
@@ -468,7 +469,6 @@ Public Class TALNOTIX
                 Lt.Add(ltr)
                 Tr.AddNewlyCreatedDBObject(ltr, True)
 
-                Tr.Commit()
                 ' Set our boolean to true.
                 Layer = True
             Else
@@ -478,6 +478,8 @@ Public Class TALNOTIX
 
             ' This sets the current layer of the side database only, not of the open drawing.
             If clCurrent Then acDB.Clayer = Lt.Item(clName)
+
+            Tr.Commit()
 
         End Using
 
@@ -557,10 +559,16 @@ Public Class TALNOTIX
             ' Set the function to true
             func = True
 
+            ' Keeps the unerased or new layer.
+            Tr.Commit()
+
         End Using
 
         ' Write the change back to the file.
         acDB.SaveAs(acDB.Filename, True, DwgVersion.AC1024, acDB.SecurityParameters)
+
+        'dispose database
+        acDB.Dispose()
 
         ' Return value
         Return func
@@ -1112,10 +1120,11 @@ Public Class TALNOTIX
             ' -5005 is PromptStatus.Keyword. The only keyword is the default's own text, so any
             ' keyword reply maps back to subDefault.
             iResult = subDefault
-        Else
-            ' Every other status, cancel included, stores pIntRes.Value, and the function still
-            ' returns True. A True result therefore does not tell an answer from a cancel.
+        ElseIf pIntRes.Status = PromptStatus.OK Then
             iResult = pIntRes.Value
+        Else
+            ' A cancel stores nothing and returns False.
+            Return False
         End If
 
         'set boolean is complite 
@@ -1168,10 +1177,11 @@ Public Class TALNOTIX
         ' if the default keyword was entered, set result to the default value
         If pdblRes.Status = -5005 Then
             dResult = subDefault
-        Else
-            ' As with integers, any status other than keyword stores Value, and True is returned
-            ' either way.
+        ElseIf pdblRes.Status = PromptStatus.OK Then
             dResult = pdblRes.Value
+        Else
+            ' As with integers, a cancel stores nothing and returns False.
+            Return False
         End If
 
         'set boolean is complite 
@@ -1683,6 +1693,9 @@ Public Class TALNOTIX
                 acDB.SaveAs(acDB.Filename, True, DwgVersion.AC1024, acDB.SecurityParameters)
 
             Catch ex As System.Exception
+
+                ' The xref file is not moved when the host drawing could not be repointed.
+                Throw
 
             End Try
 
