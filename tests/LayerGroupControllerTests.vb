@@ -113,6 +113,8 @@ Public Class LayerGroupControllerTests
                                                Dialogs.Press(f, "CommandButton14")
                                            End Sub).
             Then("LayerLayoutForm", Sub(f)
+                                        ' >>> with no layout picked adds nothing.
+                                        Dialogs.Press(f, "CommandButton3")
                                         listed = Dialogs.Find(Of ListBox)(f, "LayoutsToChangelist").Items.Cast(Of Object).ToArray()
                                         Dialogs.Press(f, "CommandButton2")
                                     End Sub)
@@ -162,13 +164,24 @@ Public Class LayerGroupControllerTests
     <Fact>
     Public Sub Help_opens_with_its_text_and_clear_empties_the_choices()
         Dim h As New Host
+        Dim added As Integer = -1
         Dim d = New Dialogs().Then(Dialog, Sub(f)
                                                Choose(f, {"ROAD"}, {"SITE"}, {"CheckRev"})
                                                Dialogs.Press(f, "CommandButton19")
                                            End Sub).
             Click("LgfHelpForm", "OK").
-            Click(Dialog, "CommandButton17", "CommandButton8")
+            Then(Dialog, Sub(f)
+                             Dialogs.Press(f, "CommandButton17")
+                             ' With nothing picked on the left, >>> adds nothing.
+                             Dialogs.Find(Of ListBox)(f, "LayoutsInDWGList").ClearSelected()
+                             Dialogs.Find(Of ListBox)(f, "XrefsInDwgList").ClearSelected()
+                             Dialogs.Press(f, "CommandButton3")
+                             Dialogs.Press(f, "cbXrefMove")
+                             added = Dialogs.Find(Of ListBox)(f, "LayoutsToChangelist").Items.Count + Dialogs.Find(Of ListBox)(f, "XREFsToChangeList").Items.Count
+                             Dialogs.Press(f, "CommandButton8")
+                         End Sub)
         Dim output = LKK(h, d)
+        Assert.Equal(0, added)
         Assert.StartsWith("LgfHelpForm:LAYER GROUP CONTROLLER", d.Seen(1))
         Assert.Equal("-layer⏎on⏎⏎⏎" & vbLf, output)
     End Sub

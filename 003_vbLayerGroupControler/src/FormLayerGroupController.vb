@@ -469,7 +469,8 @@ Public Class FormLayerGroupController
     End Sub
 
     ''' <summary>
-    ''' Adds the last layer group selected in the left list, unless the target already contains it.
+    ''' Adds the last layer group selected in the left list, unless the target already contains it or
+    ''' no group is selected.
     ''' </summary>
     Private Sub CommandButton3_Click(sender As System.Object, e As System.EventArgs) Handles CommandButton3.Click
         ' boolResult starts False, so an empty target list skips the loop and the item is added.
@@ -489,7 +490,7 @@ Public Class FormLayerGroupController
             End If
         Next
 
-        If boolResult = False Then
+        If boolResult = False AndAlso LayoutToAdd <> "" Then
             LayoutsToChangelist.Items.Add(LayoutToAdd)
         Else
 
@@ -557,7 +558,7 @@ Public Class FormLayerGroupController
             End If
         Next
 
-        If boolResult = False Then
+        If boolResult = False AndAlso XrefToAdd <> "" Then
             XREFsToChangeList.Items.Add(XrefToAdd)
         Else
 

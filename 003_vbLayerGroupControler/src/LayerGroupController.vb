@@ -587,7 +587,7 @@ Class LayerGroupController
 
                 FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(0) = "FUTR"
-                FormLayerGroupController.StrTestArray.Item(1) = "FUTRURE"
+                FormLayerGroupController.StrTestArray.Item(1) = "FUTURE"
 
             Case "GENERAL"
                 FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
@@ -714,8 +714,8 @@ Class LayerGroupController
                 FormLayerGroupController.strStringArray.RemoveRange(0, FormLayerGroupController.strStringArray.Count)
                 FormLayerGroupController.strStringArray.Item(0) = "C-SSWR*"
                 FormLayerGroupController.strStringArray.Item(1) = "C-SAN*"
-                FormLayerGroupController.strStringArray.Item(2) = "C-SSWR*"
-                FormLayerGroupController.strStringArray.Item(3) = "C-SAN*"
+                FormLayerGroupController.strStringArray.Item(2) = "V-SSWR*"
+                FormLayerGroupController.strStringArray.Item(3) = "V-SAN*"
 
                 FormLayerGroupController.StrTestArray.RemoveRange(0, FormLayerGroupController.StrTestArray.Count)
                 FormLayerGroupController.StrTestArray.Item(0) = "SSWR"
@@ -1179,10 +1179,11 @@ Class LayerGroupController
             XrefName = ""
             ' When no xref is chosen, Items(0) raises an error that is passed over and XrefName
             ' stays "". CreateLayerString treats "" as no specific xref and uses the generic "*|"
-            ' prefix. On Error Resume Next stays in force for the rest of this Sub.
+            ' prefix. Errors are passed over for this one read only.
             On Error Resume Next
             XrefName = FLGC.XREFsToChangeList.Items(j)
             Err.Clear()
+            On Error GoTo 0
 
             ' Saved so CreateXrefChangeList can restore this selection the next time the command
             ' runs. The pass with no xref saves nothing.

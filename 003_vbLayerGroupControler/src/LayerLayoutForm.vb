@@ -66,8 +66,8 @@ Public Class LayerLayoutForm
 
         Dim contains As Boolean
         Dim l As Integer = LayoutsToChangelist.Items.Count
-        ' contains starts False, so an empty change list always takes the layout; a name already
-        ' listed is skipped.
+        ' contains starts False, so an empty change list takes the layout picked; a name already
+        ' listed, or no layout picked, is skipped.
         For n As Integer = 0 To l - 1 Step +1
             Dim fetcheditem = LayoutsToChangelist.Items.Item(n)
             If LayoutToAdd = fetcheditem Then
@@ -78,7 +78,7 @@ Public Class LayerLayoutForm
             End If
         Next
 
-        If contains = False Then
+        If contains = False AndAlso LayoutToAdd <> "" Then
             LayoutsToChangelist.Items.Add(LayoutToAdd)
         Else
         End If
