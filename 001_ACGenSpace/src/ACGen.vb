@@ -226,7 +226,7 @@ Public Class ACGen
 
         LAYSET = False
         ' The document's layer object, which is not a LayerTableRecord.
-        Dim objLayer As Object = Nothing
+        Dim objLayer As Object
 
         ' Lookup errors are suppressed, so a missing name yields False instead of an exception.
         On Error Resume Next
@@ -241,7 +241,7 @@ Public Class ACGen
         End If
 
         'set variables to nothing to release them
-        objLayer = Nothing
+        ltrLayer = Nothing
 
         'blank off the error object
         Err.Clear()
