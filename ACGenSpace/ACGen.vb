@@ -88,7 +88,7 @@ Public Class ACGen
         Dim booValidRet As Boolean = False
         Dim strPrompt As String
         Dim intStartingpoint As Integer
-        Dim intValue As String
+        Dim intValue As MsgBoxResult
 
         strCurrentLayer = TALNOTIX.ThisDrawing.ActiveLayer.Name
 
@@ -166,7 +166,7 @@ Public Class ACGen
         Dim booValidRet As Boolean = False
         Dim strPrompt As String
         Dim intStartingpoint As Integer
-        Dim intValue As String
+        Dim intValue As MsgBoxResult
 
         strCurrentLayer = TALNOTIX.ThisDrawing.ActiveLayer.Name
 
@@ -216,10 +216,8 @@ Public Class ACGen
 
     Public Shared Function LAYThw(ByVal substrLayerName As String) As Boolean
 
-        Dim booRet As Boolean = False
         TALNOTIX.ThisDrawing.SendCommand("-layer" & vbCr & "thaw" & vbCr & substrLayerName & vbCr & vbCr)
-        booRet = True
-        Return booRet
+        Return True
     End Function
 
     Public Shared Function LAYSET(ByVal substrLayerName As String) As Boolean
@@ -291,21 +289,21 @@ Public Class ACGen
     Public Shared Sub LayVPFrz(ByVal substrLayerName As String)
 
         'Reset ActivePViewport > XData
-        Dim pAppNams As Object
+        Dim pXdataTypes As Object
         Dim pXdataVals As Object
 
         Dim intFirstFreeSeat As Integer = 0
         Dim intLoopCounter As Integer
         Dim varVPRes As Object = TALNOTIX.ThisDrawing.ActivePViewport
         With varVPRes
-            .GetXData("ACAD", pAppNams, pXdataVals)
+            .GetXData("ACAD", pXdataTypes, pXdataVals)
         End With
 
 
         ' ACAD xdata keeps this viewport's frozen layers as 1003 entries; the last 1003 fixes
         ' where the new name goes, and a name already listed leaves the xdata as it is.
-        For intLoopCounter = LBound(pAppNams) To UBound(pAppNams)
-            If pAppNams(intLoopCounter) = 1003 Then
+        For intLoopCounter = LBound(pXdataTypes) To UBound(pXdataTypes)
+            If pXdataTypes(intLoopCounter) = 1003 Then
                 intFirstFreeSeat = intLoopCounter + 1
                 If pXdataVals(intLoopCounter) = substrLayerName Then Exit Sub
             End If
@@ -314,8 +312,8 @@ Public Class ACGen
         ' With no 1003 entry yet, the seat becomes the index just before the last 1002 control
         ' string.
         If intFirstFreeSeat = 0 Then
-            For intLoopCounter = LBound(pAppNams) To UBound(pAppNams)
-                If pAppNams(intLoopCounter) = 1002 Then
+            For intLoopCounter = LBound(pXdataTypes) To UBound(pXdataTypes)
+                If pXdataTypes(intLoopCounter) = 1002 Then
                     intFirstFreeSeat = intLoopCounter - 1
                 End If
             Next
@@ -323,23 +321,23 @@ Public Class ACGen
 
         ' The name is written at the seat and 1002 "}" entries follow, so anything after the seat
         ' is replaced.
-        pAppNams(intFirstFreeSeat) = 1003
+        pXdataTypes(intFirstFreeSeat) = 1003
         pXdataVals(intFirstFreeSeat) = substrLayerName
-        ReDim Preserve pAppNams(intFirstFreeSeat + 1)
+        ReDim Preserve pXdataTypes(intFirstFreeSeat + 1)
         ReDim Preserve pXdataVals(intFirstFreeSeat + 1)
-        pAppNams(intFirstFreeSeat + 1) = 1002
+        pXdataTypes(intFirstFreeSeat + 1) = 1002
 
         pXdataVals(intFirstFreeSeat + 1) = "}"
 
 
-        ReDim Preserve pAppNams(intFirstFreeSeat + 2)
+        ReDim Preserve pXdataTypes(intFirstFreeSeat + 2)
         ReDim Preserve pXdataVals(intFirstFreeSeat + 2)
-        pAppNams(intFirstFreeSeat + 2) = 1002
+        pXdataTypes(intFirstFreeSeat + 2) = 1002
 
         pXdataVals(intFirstFreeSeat + 2) = "}"
 
         With varVPRes
-            .SetXData(pAppNams, pXdataVals)
+            .SetXData(pXdataTypes, pXdataVals)
         End With
 
 
