@@ -286,9 +286,7 @@ Public Class TALNOTIX
                 (PromptResult.ObjectId, OpenMode.ForRead)
 
                 ' AcadObject is the entity's COM object, which the AcadCircle result holds.
-                Dim acCircleResult = CirEnt.AcadObject
-
-                accirResult = acCircleResult
+                accirResult = CirEnt.AcadObject
 
                 Tr.Commit()
 
@@ -349,7 +347,6 @@ Public Class TALNOTIX
                 acLinetypeTable = Tr.GetObject(Db.LinetypeTableId, OpenMode.ForRead)
 
                 'Check to see if the linetype exists
-                Dim CenterID As ObjectId
                 ' A missing linetype does not stop creation. The layer keeps the linetype a new
                 ' record starts with, and LtError becomes "DNE". LtError is written only when a
                 ' layer is created, so when the layer already exists it keeps the value from an
@@ -451,7 +448,6 @@ Public Class TALNOTIX
                 acLinetypeTable = Tr.GetObject(acDB.LinetypeTableId, OpenMode.ForRead)
 
                 'Check to see if the linetype exists
-                Dim CenterID As ObjectId
                 If acLinetypeTable.Has(clLineType) = True Then
 
                     'Set the linetype of the layer
@@ -747,7 +743,7 @@ Public Class TALNOTIX
         acDB.ReadDwgFile(dwgfilename, FileOpenMode.OpenForReadAndAllShare, False, "")
 
         Dim CurrentLayout As Autodesk.AutoCAD.DatabaseServices.Layout
-        Dim AutoCADLayoutManger As Autodesk.AutoCAD.DatabaseServices.LayoutManager
+        Dim AutoCADLayoutManager As Autodesk.AutoCAD.DatabaseServices.LayoutManager
 
         CurrentLayout = Nothing
         ' LayoutManager.Current speaks for the working database, so the file's database is made the
@@ -758,9 +754,9 @@ Public Class TALNOTIX
             Try
 
                 HostApplicationServices.WorkingDatabase = acDB
-                AutoCADLayoutManger = LayoutManager.Current
-                CurrentLayout = Tr.GetObject(AutoCADLayoutManger.GetLayoutId _
-                (AutoCADLayoutManger.CurrentLayout), OpenMode.ForRead)
+                AutoCADLayoutManager = LayoutManager.Current
+                CurrentLayout = Tr.GetObject(AutoCADLayoutManager.GetLayoutId _
+                (AutoCADLayoutManager.CurrentLayout), OpenMode.ForRead)
 
             Catch ex As Autodesk.AutoCAD.Runtime.Exception
 
@@ -840,14 +836,14 @@ Public Class TALNOTIX
 
         ' Get the selected objects.}
 
-        Dim selPoly As PromptSelectionResult = Ed.GetSelection(SelOpts, sFilter)
+        Dim SelSet As PromptSelectionResult = Ed.GetSelection(SelOpts, sFilter)
 
         ' Verify the request was not cancelled.
-        If selPoly.Status <> PromptStatus.OK Then
+        If SelSet.Status <> PromptStatus.OK Then
 
         Else
             'set up to assign the selections to the objectid array using the result value
-            ssResult = selPoly.Value
+            ssResult = SelSet.Value
 
             'set up array using selection set and declare variables used
             idArray = ssResult.GetObjectIds()
@@ -887,9 +883,9 @@ Public Class TALNOTIX
     Public Shared Function SsGetStuff(ByVal subPrompt As String) As Boolean
 
         '  Result passed bool
-        Dim ssResult As Boolean
+        Dim func As Boolean
         'initialize boolean
-        ssResult = False
+        func = False
 
         ' Create the prompt options for objects in the selection set.
         SelOpts.MessageForAdding() = (subPrompt)
@@ -906,17 +902,14 @@ Public Class TALNOTIX
 
         Else
             'set up to assign the selections to the objectid array using the result value
-            ssSelSet = SelSet.Value
-            ' This is the local Boolean, not the shared property. The local hides the ssResult
-            ' property inside this function, so the selection was written straight to ssSelSet
-            ' above, which is the field the ssResult property returns.
-            ssResult = True
+            ssResult = SelSet.Value
+            func = True
 
         End If
 
         'Return boolean
 
-        Return ssResult
+        Return func
 
     End Function
 
@@ -925,7 +918,7 @@ Public Class TALNOTIX
     Public Shared Function SsGetLwPlines() As Boolean
 
         '  Result passed bool
-        Dim ssResult As Boolean
+        Dim func As Boolean
 
         ' Create an array of filters to feed into the selection set
         Dim aFilters(0) As TypedValue
@@ -937,7 +930,7 @@ Public Class TALNOTIX
         Dim sFilter As New SelectionFilter(aFilters)
 
         'initialize boolean
-        ssResult = False
+        func = False
 
         ' Create the prompt options for objects in the selection set.
         SelOpts.MessageForAdding() = ("Select lW polylines:")
@@ -954,16 +947,14 @@ Public Class TALNOTIX
 
         Else
             'set up to assign the selections to the objectid array using the result value
-            ssSelSet = SelSet.Value
-            ' As in SsGetStuff, the local Boolean hides the ssResult property here, so the
-            ' selection goes to ssSelSet directly.
-            ssResult = True
+            ssResult = SelSet.Value
+            func = True
 
         End If
 
         'Return boolean
 
-        Return ssResult
+        Return func
 
     End Function
 
@@ -1010,8 +1001,6 @@ Public Class TALNOTIX
         Else
             'set up to assign the selections to the objectid array using the result value
             ssResult = SelSet.Value
-            ' Here no local hides the property, so the selection goes through the shared ssResult
-            ' property.
             func = True
         End If
 
@@ -1067,11 +1056,10 @@ Public Class TALNOTIX
         Dim pIntRes As PromptIntegerResult = Ed.GetInteger(pIntOpts)
 
 
-        ' This uses the result Enums. If -5005 came back
+        ' This uses the result Enums. If Keyword came back
         ' the user entered a keyword and not a value. In the case of a keyword,
         ' the Result will not have a viable value stored.
-        If pIntRes.Status = -5005 Then
-            ' -5005 is the value of PromptStatus.Keyword.
+        If pIntRes.Status = PromptStatus.Keyword Then
             Application.ShowAlertDialog("Entered keyword: " + pIntRes.StringResult)
         Else
             Application.ShowAlertDialog("Entered value: " + pIntRes.Value.ToString)
@@ -1116,9 +1104,8 @@ Public Class TALNOTIX
         Dim pIntRes As PromptIntegerResult = Ed.GetInteger(pIntOpts)
 
         ' if the default keyword was entered, use the default value
-        If pIntRes.Status = -5005 Then
-            ' -5005 is PromptStatus.Keyword. The only keyword is the default's own text, so any
-            ' keyword reply maps back to subDefault.
+        If pIntRes.Status = PromptStatus.Keyword Then
+            ' The only keyword is the default's own text, so any keyword reply maps back to subDefault.
             iResult = subDefault
         ElseIf pIntRes.Status = PromptStatus.OK Then
             iResult = pIntRes.Value
@@ -1175,7 +1162,7 @@ Public Class TALNOTIX
         Dim pdblRes As PromptDoubleResult = Ed.GetDouble(pdblOpts)
 
         ' if the default keyword was entered, set result to the default value
-        If pdblRes.Status = -5005 Then
+        If pdblRes.Status = PromptStatus.Keyword Then
             dResult = subDefault
         ElseIf pdblRes.Status = PromptStatus.OK Then
             dResult = pdblRes.Value
