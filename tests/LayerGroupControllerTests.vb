@@ -9,7 +9,7 @@ Public Class LayerGroupControllerTests
     Private Shared Sub Choose(f As Form, groups As String(), Optional xrefs As String() = Nothing, Optional ticks As String() = Nothing)
         Dialogs.Press(f, "CommandButton17")
         For Each g In groups
-            Dialogs.Pick(f, "LayoutsInDWGList", g)
+            Dialogs.Pick(f, "GroupsAvailableList", g)
             Dialogs.Press(f, "CommandButton3")
         Next
         For Each x In If(xrefs, {})
@@ -79,7 +79,7 @@ Public Class LayerGroupControllerTests
                                                            Dialogs.Find(Of CheckBox)(f, "checkShowString").Checked = False
                                                            Dialogs.Press(f, "CommandButton6")
                                                            Dialogs.Press(f, "cbXrefRemoveAll")
-                                                           Dialogs.Pick(f, "LayoutsInDWGList", "WORK")
+                                                           Dialogs.Pick(f, "GroupsAvailableList", "WORK")
                                                            Dialogs.Press(f, "CommandButton3")
                                                            Dialogs.Press(f, "CommandButton20")
                                                        End Sub))
@@ -139,7 +139,7 @@ Public Class LayerGroupControllerTests
         Dim closed = LKK(h, New Dialogs().Then(Dialog, Sub(f) f.Close()))
         Dim cancelled = LKK(h, New Dialogs().Click(Dialog, "CANCEL"))
         Dim second = LKK(h, New Dialogs().Then(Dialog, Sub(f)
-                                                           restored = Dialogs.Find(Of ListBox)(f, "LayoutsToChangelist").Items.Cast(Of Object).ToArray()
+                                                           restored = Dialogs.Find(Of ListBox)(f, "GroupsToChangeList").Items.Cast(Of Object).ToArray()
                                                            levels = Dialogs.Find(Of ComboBox)(f, "ComboBoxScaleLevel").Items.Cast(Of Object).ToArray()
                                                            Dialogs.Press(f, "CommandButton9")
                                                        End Sub))
@@ -173,11 +173,11 @@ Public Class LayerGroupControllerTests
             Then(Dialog, Sub(f)
                              Dialogs.Press(f, "CommandButton17")
                              ' With nothing picked on the left, >>> adds nothing.
-                             Dialogs.Find(Of ListBox)(f, "LayoutsInDWGList").ClearSelected()
+                             Dialogs.Find(Of ListBox)(f, "GroupsAvailableList").ClearSelected()
                              Dialogs.Find(Of ListBox)(f, "XrefsInDwgList").ClearSelected()
                              Dialogs.Press(f, "CommandButton3")
                              Dialogs.Press(f, "cbXrefMove")
-                             added = Dialogs.Find(Of ListBox)(f, "LayoutsToChangelist").Items.Count + Dialogs.Find(Of ListBox)(f, "XREFsToChangeList").Items.Count
+                             added = Dialogs.Find(Of ListBox)(f, "GroupsToChangeList").Items.Count + Dialogs.Find(Of ListBox)(f, "XREFsToChangeList").Items.Count
                              Dialogs.Press(f, "CommandButton8")
                          End Sub)
         Dim output = LKK(h, d)

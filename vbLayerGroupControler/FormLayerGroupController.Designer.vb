@@ -35,9 +35,9 @@ Partial Class FormLayerGroupController
         Me.Panel2 = New System.Windows.Forms.Panel()
         Me.Label3 = New System.Windows.Forms.Label()
         Me.CommandButton6 = New System.Windows.Forms.Button()
-        Me.LayoutsInDWGList = New System.Windows.Forms.ListBox()
+        Me.GroupsAvailableList = New System.Windows.Forms.ListBox()
         Me.CommandButton5 = New System.Windows.Forms.Button()
-        Me.LayoutsToChangelist = New System.Windows.Forms.ListBox()
+        Me.GroupsToChangeList = New System.Windows.Forms.ListBox()
         Me.CommandButton4 = New System.Windows.Forms.Button()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.CommandButton3 = New System.Windows.Forms.Button()
@@ -207,9 +207,9 @@ Partial Class FormLayerGroupController
         '
         Me.Panel2.Controls.Add(Me.Label3)
         Me.Panel2.Controls.Add(Me.CommandButton6)
-        Me.Panel2.Controls.Add(Me.LayoutsInDWGList)
+        Me.Panel2.Controls.Add(Me.GroupsAvailableList)
         Me.Panel2.Controls.Add(Me.CommandButton5)
-        Me.Panel2.Controls.Add(Me.LayoutsToChangelist)
+        Me.Panel2.Controls.Add(Me.GroupsToChangeList)
         Me.Panel2.Controls.Add(Me.CommandButton4)
         Me.Panel2.Controls.Add(Me.Label4)
         Me.Panel2.Controls.Add(Me.CommandButton3)
@@ -236,13 +236,13 @@ Partial Class FormLayerGroupController
         Me.CommandButton6.Text = "ALL <<<"
         Me.CommandButton6.UseVisualStyleBackColor = True
         '
-        'LayoutsInDWGList
+        'GroupsAvailableList
         '
-        Me.LayoutsInDWGList.FormattingEnabled = True
-        Me.LayoutsInDWGList.Location = New System.Drawing.Point(6, 22)
-        Me.LayoutsInDWGList.Name = "LayoutsInDWGList"
-        Me.LayoutsInDWGList.Size = New System.Drawing.Size(167, 914)
-        Me.LayoutsInDWGList.TabIndex = 3
+        Me.GroupsAvailableList.FormattingEnabled = True
+        Me.GroupsAvailableList.Location = New System.Drawing.Point(6, 22)
+        Me.GroupsAvailableList.Name = "GroupsAvailableList"
+        Me.GroupsAvailableList.Size = New System.Drawing.Size(167, 914)
+        Me.GroupsAvailableList.TabIndex = 3
         '
         'CommandButton5
         '
@@ -253,13 +253,13 @@ Partial Class FormLayerGroupController
         Me.CommandButton5.Text = "<<<"
         Me.CommandButton5.UseVisualStyleBackColor = True
         '
-        'LayoutsToChangelist
+        'GroupsToChangeList
         '
-        Me.LayoutsToChangelist.FormattingEnabled = True
-        Me.LayoutsToChangelist.Location = New System.Drawing.Point(276, 22)
-        Me.LayoutsToChangelist.Name = "LayoutsToChangelist"
-        Me.LayoutsToChangelist.Size = New System.Drawing.Size(167, 914)
-        Me.LayoutsToChangelist.TabIndex = 4
+        Me.GroupsToChangeList.FormattingEnabled = True
+        Me.GroupsToChangeList.Location = New System.Drawing.Point(276, 22)
+        Me.GroupsToChangeList.Name = "GroupsToChangeList"
+        Me.GroupsToChangeList.Size = New System.Drawing.Size(167, 914)
+        Me.GroupsToChangeList.TabIndex = 4
         '
         'CommandButton4
         '
@@ -884,9 +884,9 @@ Partial Class FormLayerGroupController
     Friend WithEvents Panel2 As System.Windows.Forms.Panel
     Friend WithEvents Label3 As System.Windows.Forms.Label
     Friend WithEvents CommandButton6 As System.Windows.Forms.Button
-    Friend WithEvents LayoutsInDWGList As System.Windows.Forms.ListBox
+    Friend WithEvents GroupsAvailableList As System.Windows.Forms.ListBox
     Friend WithEvents CommandButton5 As System.Windows.Forms.Button
-    Friend WithEvents LayoutsToChangelist As System.Windows.Forms.ListBox
+    Friend WithEvents GroupsToChangeList As System.Windows.Forms.ListBox
     Friend WithEvents CommandButton4 As System.Windows.Forms.Button
     Friend WithEvents Label4 As System.Windows.Forms.Label
     Friend WithEvents CommandButton3 As System.Windows.Forms.Button

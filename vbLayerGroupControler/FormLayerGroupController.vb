@@ -8,8 +8,8 @@ Public Class FormLayerGroupController
     Private Shared objStrTestArray As AppendingStringList = New AppendingStringList
 
 
-    Private Shared strLayoutToAdd As String
-    Private Shared strLayoutToRemove As String
+    Private Shared strGroupToAdd As String
+    Private Shared strGroupToRemove As String
     Private Shared strLayerString As String
     Private Shared booExcludeXrefs As Boolean
     Private Shared booIsTfsKeyWord As Boolean
@@ -32,20 +32,20 @@ Public Class FormLayerGroupController
     Shared iChangeListCount As Int32
     Shared iChangeXrefListCount As Int32
 
-    Public Shared Property LayoutToAdd() As String
+    Public Shared Property GroupToAdd() As String
         Get
-            Return strLayoutToAdd
+            Return strGroupToAdd
         End Get
         Set(ByVal value As String)
-            strLayoutToAdd = value
+            strGroupToAdd = value
         End Set
     End Property
-    Public Shared Property LayoutToRemove() As String
+    Public Shared Property GroupToRemove() As String
         Get
-            Return strLayoutToRemove
+            Return strGroupToRemove
         End Get
         Set(ByVal value As String)
-            strLayoutToRemove = value
+            strGroupToRemove = value
         End Set
     End Property
     Public Shared Property LayerString() As String
@@ -355,10 +355,10 @@ Public Class FormLayerGroupController
         ' The For bound is evaluated once, so removing index 0 Count times empties the list. For
         ' example, 3 items gives i = 0..2 and three RemoveAt(0) calls. An empty list gives 0 To
         ' -1, so there are no passes.
-        For i = 0 To (LayoutsToChangelist.Items.Count - 1)
-            LayoutsToChangelist.Items.RemoveAt(0)
+        For i = 0 To (GroupsToChangeList.Items.Count - 1)
+            GroupsToChangeList.Items.RemoveAt(0)
         Next
-        LayoutsToChangelist.ClearSelected()
+        GroupsToChangeList.ClearSelected()
         ' This local j shadows the instance field j.
         Dim j As Int32
         For j = 0 To (XREFsToChangeList.Items.Count - 1)
@@ -423,10 +423,10 @@ Public Class FormLayerGroupController
     ''' </summary>
     Private Sub CommandButton6_Click(sender As System.Object, e As System.EventArgs) Handles CommandButton6.Click
         Dim i As Int32
-        For i = 0 To (LayoutsToChangelist.Items.Count - 1)
-            LayoutsToChangelist.Items.RemoveAt(0)
+        For i = 0 To (GroupsToChangeList.Items.Count - 1)
+            GroupsToChangeList.Items.RemoveAt(0)
         Next
-        LayoutsToChangelist.ClearSelected()
+        GroupsToChangeList.ClearSelected()
         ChangeListArray.RemoveRange(0, ChangeListArray.Count)
         GroupListExists = False
     End Sub
@@ -435,16 +435,16 @@ Public Class FormLayerGroupController
 
         ' ChangeListCount is stored on the Shared property as a side effect, before the item is
         ' removed.
-        ChangeListCount = LayoutsToChangelist.Items.Count
+        ChangeListCount = GroupsToChangeList.Items.Count
 
         If ChangeListCount = 0 Then
             Exit Sub
         End If
         ' SelectedIndex is -1 when nothing is selected; RemoveAt(-1) would throw.
-        If LayoutsToChangelist.SelectedIndex = -1 Then
+        If GroupsToChangeList.SelectedIndex = -1 Then
             Exit Sub
         Else
-            LayoutsToChangelist.Items.RemoveAt(LayoutsToChangelist.SelectedIndex)
+            GroupsToChangeList.Items.RemoveAt(GroupsToChangeList.SelectedIndex)
         End If
     End Sub
 
@@ -454,15 +454,15 @@ Public Class FormLayerGroupController
     ''' </summary>
     Private Sub CommandButton4_Click(sender As System.Object, e As System.EventArgs) Handles CommandButton4.Click
         Dim i As Int32
-        For i = 0 To (LayoutsToChangelist.Items.Count - 1)
-            LayoutsToChangelist.Items.RemoveAt(0)
+        For i = 0 To (GroupsToChangeList.Items.Count - 1)
+            GroupsToChangeList.Items.RemoveAt(0)
         Next
-        LayoutsToChangelist.ClearSelected()
-        Dim intCount As Int32 = LayoutsInDWGList.Items.Count
+        GroupsToChangeList.ClearSelected()
+        Dim intCount As Int32 = GroupsAvailableList.Items.Count
         Dim itemText As Object
         For i = 0 To (intCount - 1)
-            itemText = LayoutsInDWGList.Items(i)
-            LayoutsToChangelist.Items.Add(itemText)
+            itemText = GroupsAvailableList.Items(i)
+            GroupsToChangeList.Items.Add(itemText)
         Next
 
 
@@ -475,14 +475,14 @@ Public Class FormLayerGroupController
     Private Sub CommandButton3_Click(sender As System.Object, e As System.EventArgs) Handles CommandButton3.Click
         ' boolResult starts False, so an empty target list skips the loop and the item is added.
         Dim boolResult As Boolean
-        Dim intCount As Int32 = LayoutsToChangelist.Items.Count
+        Dim intCount As Int32 = GroupsToChangeList.Items.Count
         Dim itemText As Object
         Dim i As Int32
         For i = 0 To (intCount - 1)
-            itemText = LayoutsToChangelist.Items(i)
+            itemText = GroupsToChangeList.Items(i)
             ' Compares a String with an Object, which relies on late binding under Option Strict
             ' Off. The match is exact and case-sensitive with the default Option Compare Binary.
-            If LayoutToAdd = itemText Then
+            If GroupToAdd = itemText Then
                 boolResult = True
                 Exit For
             Else
@@ -490,8 +490,8 @@ Public Class FormLayerGroupController
             End If
         Next
 
-        If boolResult = False AndAlso LayoutToAdd <> "" Then
-            LayoutsToChangelist.Items.Add(LayoutToAdd)
+        If boolResult = False AndAlso GroupToAdd <> "" Then
+            GroupsToChangeList.Items.Add(GroupToAdd)
         Else
 
         End If
@@ -565,10 +565,10 @@ Public Class FormLayerGroupController
         End If
     End Sub
 
-    Private Sub LayoutsInDWGList_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles LayoutsInDWGList.SelectedIndexChanged
+    Private Sub GroupsAvailableList_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles GroupsAvailableList.SelectedIndexChanged
         ' ListBox.Text gives the selected item's text, or an empty string when the selection is
-        ' cleared. LayoutToAdd therefore keeps only the most recent selection.
-        LayoutToAdd = Me.LayoutsInDWGList.Text
+        ' cleared. GroupToAdd therefore keeps only the most recent selection.
+        GroupToAdd = Me.GroupsAvailableList.Text
 
 
 

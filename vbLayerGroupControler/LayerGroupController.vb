@@ -294,84 +294,83 @@ Class LayerGroupController
 
 
     ''' <summary>
-    ''' Reuses the LayoutsInDWGList box on FLGC as the list of layer groups. Each entry is a key
-    ''' looked up in CreateStringArrays, and the blank rows are separators that ProcessLayerStrings
-    ''' skips.
+    ''' Fills the list of layer groups on FLGC. Each entry is a key looked up in CreateStringArrays,
+    ''' and the blank rows are separators that ProcessLayerStrings skips.
     ''' </summary>
     Private Sub CreateFilterList()
         Dim i As Integer
 
-        For i = FLGC.LayoutsInDWGList.Items.Count - 1 To 0 Step -1
-            FLGC.LayoutsInDWGList.Items.RemoveAt(i)
+        For i = FLGC.GroupsAvailableList.Items.Count - 1 To 0 Step -1
+            FLGC.GroupsAvailableList.Items.RemoveAt(i)
         Next i
-        FLGC.LayoutsInDWGList.ClearSelected()
+        FLGC.GroupsAvailableList.ClearSelected()
 
-        For i = FLGC.LayoutsToChangelist.Items.Count - 1 To 0 Step -1
-            FLGC.LayoutsToChangelist.Items.RemoveAt(i)
+        For i = FLGC.GroupsToChangeList.Items.Count - 1 To 0 Step -1
+            FLGC.GroupsToChangeList.Items.RemoveAt(i)
         Next i
-        FLGC.LayoutsToChangelist.ClearSelected()
+        FLGC.GroupsToChangeList.ClearSelected()
 
         ' "ALL" turns the filter into "*", which matches every layer.
-        FLGC.LayoutsInDWGList.Items.Add("ALL")
-        FLGC.LayoutsInDWGList.Items.Add("")
-        FLGC.LayoutsInDWGList.Items.Add("3D")
-        FLGC.LayoutsInDWGList.Items.Add("ALIGN")
-        FLGC.LayoutsInDWGList.Items.Add("ALIGN LABELS")
-        FLGC.LayoutsInDWGList.Items.Add("BUILDING")
-        FLGC.LayoutsInDWGList.Items.Add("CIVIL")
-        FLGC.LayoutsInDWGList.Items.Add("CORRIDOR")
-        FLGC.LayoutsInDWGList.Items.Add("DEMO")
-        FLGC.LayoutsInDWGList.Items.Add("DIMENSION")
-        FLGC.LayoutsInDWGList.Items.Add("DRAINAGE")
-        FLGC.LayoutsInDWGList.Items.Add("ELECTRICAL")
-        FLGC.LayoutsInDWGList.Items.Add("ESC")
-        FLGC.LayoutsInDWGList.Items.Add("EXISTING")
-        FLGC.LayoutsInDWGList.Items.Add("FUTURE")
-        FLGC.LayoutsInDWGList.Items.Add("GENERAL")
-        FLGC.LayoutsInDWGList.Items.Add("GRADING")
-        FLGC.LayoutsInDWGList.Items.Add("GRID")
-        FLGC.LayoutsInDWGList.Items.Add("HATCH")
-        FLGC.LayoutsInDWGList.Items.Add("LANDSCAPE")
-        FLGC.LayoutsInDWGList.Items.Add("PAVEMENT")
-        FLGC.LayoutsInDWGList.Items.Add("PIPE NETWORK")
-        FLGC.LayoutsInDWGList.Items.Add("PLAY")
-        FLGC.LayoutsInDWGList.Items.Add("PROFILE")
-        FLGC.LayoutsInDWGList.Items.Add("REVISION")
-        FLGC.LayoutsInDWGList.Items.Add("ROAD")
-        FLGC.LayoutsInDWGList.Items.Add("SITE")
-        FLGC.LayoutsInDWGList.Items.Add("STORM")
-        FLGC.LayoutsInDWGList.Items.Add("SANITARY")
-        FLGC.LayoutsInDWGList.Items.Add("SURFACE")
-        FLGC.LayoutsInDWGList.Items.Add("TEXT")
-        FLGC.LayoutsInDWGList.Items.Add("TOPO")
-        FLGC.LayoutsInDWGList.Items.Add("UTILITY")
-        FLGC.LayoutsInDWGList.Items.Add("WATER")
-        FLGC.LayoutsInDWGList.Items.Add("WORK")
-        FLGC.LayoutsInDWGList.Items.Add("")
-        FLGC.LayoutsInDWGList.Items.Add("ARCH")
-        FLGC.LayoutsInDWGList.Items.Add("BEAM")
-        FLGC.LayoutsInDWGList.Items.Add("COLUMN")
-        FLGC.LayoutsInDWGList.Items.Add("DECK")
-        FLGC.LayoutsInDWGList.Items.Add("DOOR")
-        FLGC.LayoutsInDWGList.Items.Add("FLOOR")
-        FLGC.LayoutsInDWGList.Items.Add("ROOF")
-        FLGC.LayoutsInDWGList.Items.Add("WALL")
-        FLGC.LayoutsInDWGList.Items.Add("WINDOW")
-        FLGC.LayoutsInDWGList.Items.Add("")
-        FLGC.LayoutsInDWGList.Items.Add("A")
-        FLGC.LayoutsInDWGList.Items.Add("C")
-        FLGC.LayoutsInDWGList.Items.Add("E")
-        FLGC.LayoutsInDWGList.Items.Add("F")
-        FLGC.LayoutsInDWGList.Items.Add("G")
-        FLGC.LayoutsInDWGList.Items.Add("I")
-        FLGC.LayoutsInDWGList.Items.Add("L")
-        FLGC.LayoutsInDWGList.Items.Add("M")
-        FLGC.LayoutsInDWGList.Items.Add("Q")
-        FLGC.LayoutsInDWGList.Items.Add("P")
-        FLGC.LayoutsInDWGList.Items.Add("S")
-        FLGC.LayoutsInDWGList.Items.Add("T")
-        FLGC.LayoutsInDWGList.Items.Add("V")
-        FLGC.LayoutsInDWGList.Items.Add("Z")
+        FLGC.GroupsAvailableList.Items.Add("ALL")
+        FLGC.GroupsAvailableList.Items.Add("")
+        FLGC.GroupsAvailableList.Items.Add("3D")
+        FLGC.GroupsAvailableList.Items.Add("ALIGN")
+        FLGC.GroupsAvailableList.Items.Add("ALIGN LABELS")
+        FLGC.GroupsAvailableList.Items.Add("BUILDING")
+        FLGC.GroupsAvailableList.Items.Add("CIVIL")
+        FLGC.GroupsAvailableList.Items.Add("CORRIDOR")
+        FLGC.GroupsAvailableList.Items.Add("DEMO")
+        FLGC.GroupsAvailableList.Items.Add("DIMENSION")
+        FLGC.GroupsAvailableList.Items.Add("DRAINAGE")
+        FLGC.GroupsAvailableList.Items.Add("ELECTRICAL")
+        FLGC.GroupsAvailableList.Items.Add("ESC")
+        FLGC.GroupsAvailableList.Items.Add("EXISTING")
+        FLGC.GroupsAvailableList.Items.Add("FUTURE")
+        FLGC.GroupsAvailableList.Items.Add("GENERAL")
+        FLGC.GroupsAvailableList.Items.Add("GRADING")
+        FLGC.GroupsAvailableList.Items.Add("GRID")
+        FLGC.GroupsAvailableList.Items.Add("HATCH")
+        FLGC.GroupsAvailableList.Items.Add("LANDSCAPE")
+        FLGC.GroupsAvailableList.Items.Add("PAVEMENT")
+        FLGC.GroupsAvailableList.Items.Add("PIPE NETWORK")
+        FLGC.GroupsAvailableList.Items.Add("PLAY")
+        FLGC.GroupsAvailableList.Items.Add("PROFILE")
+        FLGC.GroupsAvailableList.Items.Add("REVISION")
+        FLGC.GroupsAvailableList.Items.Add("ROAD")
+        FLGC.GroupsAvailableList.Items.Add("SITE")
+        FLGC.GroupsAvailableList.Items.Add("STORM")
+        FLGC.GroupsAvailableList.Items.Add("SANITARY")
+        FLGC.GroupsAvailableList.Items.Add("SURFACE")
+        FLGC.GroupsAvailableList.Items.Add("TEXT")
+        FLGC.GroupsAvailableList.Items.Add("TOPO")
+        FLGC.GroupsAvailableList.Items.Add("UTILITY")
+        FLGC.GroupsAvailableList.Items.Add("WATER")
+        FLGC.GroupsAvailableList.Items.Add("WORK")
+        FLGC.GroupsAvailableList.Items.Add("")
+        FLGC.GroupsAvailableList.Items.Add("ARCH")
+        FLGC.GroupsAvailableList.Items.Add("BEAM")
+        FLGC.GroupsAvailableList.Items.Add("COLUMN")
+        FLGC.GroupsAvailableList.Items.Add("DECK")
+        FLGC.GroupsAvailableList.Items.Add("DOOR")
+        FLGC.GroupsAvailableList.Items.Add("FLOOR")
+        FLGC.GroupsAvailableList.Items.Add("ROOF")
+        FLGC.GroupsAvailableList.Items.Add("WALL")
+        FLGC.GroupsAvailableList.Items.Add("WINDOW")
+        FLGC.GroupsAvailableList.Items.Add("")
+        FLGC.GroupsAvailableList.Items.Add("A")
+        FLGC.GroupsAvailableList.Items.Add("C")
+        FLGC.GroupsAvailableList.Items.Add("E")
+        FLGC.GroupsAvailableList.Items.Add("F")
+        FLGC.GroupsAvailableList.Items.Add("G")
+        FLGC.GroupsAvailableList.Items.Add("I")
+        FLGC.GroupsAvailableList.Items.Add("L")
+        FLGC.GroupsAvailableList.Items.Add("M")
+        FLGC.GroupsAvailableList.Items.Add("Q")
+        FLGC.GroupsAvailableList.Items.Add("P")
+        FLGC.GroupsAvailableList.Items.Add("S")
+        FLGC.GroupsAvailableList.Items.Add("T")
+        FLGC.GroupsAvailableList.Items.Add("V")
+        FLGC.GroupsAvailableList.Items.Add("Z")
 
     End Sub
 
@@ -1025,14 +1024,14 @@ Class LayerGroupController
     Private Sub CreateGroupChangeList()
         Dim i As Integer
 
-        For i = FLGC.LayoutsToChangelist.Items.Count - 1 To 0 Step -1
-            FLGC.LayoutsToChangelist.Items.RemoveAt(i)
+        For i = FLGC.GroupsToChangeList.Items.Count - 1 To 0 Step -1
+            FLGC.GroupsToChangeList.Items.RemoveAt(i)
         Next
-        FLGC.LayoutsToChangelist.ClearSelected()
+        FLGC.GroupsToChangeList.ClearSelected()
 
         If FormLayerGroupController.GroupListExists = True Then
             For i = 0 To FormLayerGroupController.ChangeListArray.Count - 1
-                FLGC.LayoutsToChangelist.Items.Add(FormLayerGroupController.ChangeListArray(i))
+                FLGC.GroupsToChangeList.Items.Add(FormLayerGroupController.ChangeListArray(i))
             Next
 
         Else
@@ -1190,11 +1189,11 @@ Class LayerGroupController
             If XrefName <> "" Then FormLayerGroupController.ChangeXrefArray.Item(j) = XrefName
             FormLayerGroupController.XrefListExists = True
 
-            ChangeListCount = FLGC.LayoutsToChangelist.Items.Count
+            ChangeListCount = FLGC.GroupsToChangeList.Items.Count
 
             For i = 0 To ChangeListCount - 1
-                TempItem = FLGC.LayoutsToChangelist.Items.Item(i)
-                ChangeListCount = FLGC.LayoutsToChangelist.Items.Count
+                TempItem = FLGC.GroupsToChangeList.Items.Item(i)
+                ChangeListCount = FLGC.GroupsToChangeList.Items.Count
                 ' Saved so CreateGroupChangeList can restore the group selection on the next run.
                 FormLayerGroupController.ChangeListArray.Item(i) = TempItem
                 CreateStringArrays(TempItem)
