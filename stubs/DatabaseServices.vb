@@ -98,10 +98,6 @@ Namespace Autodesk.AutoCAD.DatabaseServices
         End Function
     End Structure
 
-    Public Class ObjectIdCollection
-        Inherits System.Collections.ObjectModel.Collection(Of ObjectId)
-    End Class
-
     Public MustInherit Class DBObject
         Implements IDisposable
         Friend HandleValue As Long

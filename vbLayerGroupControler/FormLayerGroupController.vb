@@ -402,20 +402,19 @@ Public Class FormLayerGroupController
 
 
     ''' <summary>
-    ''' Under Option Strict Off, "true" is converted to Boolean True. CheckedChanged fires for the
-    ''' button being unchecked as well as the one being checked, so any change of space sets the
-    ''' override. Nothing in this form sets it back to False.
+    ''' CheckedChanged fires for the button being unchecked as well as the one being checked, so any
+    ''' change of space sets the override. Nothing in this form sets it back to False.
     ''' </summary>
     Private Sub optionModel_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles optionModel.CheckedChanged
-        OverrideSpaceDefault = "true"
+        OverrideSpaceDefault = True
     End Sub
 
     Private Sub optionModelAndPaper_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles optionModelAndPaper.CheckedChanged
-        OverrideSpaceDefault = "true"
+        OverrideSpaceDefault = True
     End Sub
 
     Private Sub OptionPaper_CheckedChanged(sender As System.Object, e As System.EventArgs) Handles OptionPaper.CheckedChanged
-        OverrideSpaceDefault = "true"
+        OverrideSpaceDefault = True
     End Sub
 
     ''' <summary>

@@ -38,7 +38,7 @@ Class LayerGroupController
     Dim Pos As Integer
     Dim objViewport As Acdb.Viewport
     Dim Ent As Acdb.Entity
-    Dim intObjCOunt As Integer
+    Dim intObjCount As Integer
     Dim VPP As Acdb.Viewport
 
 
@@ -210,13 +210,13 @@ Class LayerGroupController
                     ' Counts every paper-space object, not only viewports. The object at position
                     ' 0 is handled as the layout's own paper-space viewport, and every later
                     ' viewport as a floating viewport.
-                    intObjCOunt = 0
+                    intObjCount = 0
 
                     For Each PaperSpaceItem In TALNOTIX.ThisDrawing.PaperSpace
                         If PaperSpaceItem.ObjectName = "AcDbViewport" Then
                             VPP = PaperSpaceItem
 
-                            If intObjCOunt > 0 Then
+                            If intObjCount > 0 Then
 
                                 If FormLayerGroupController.AffectModelSpace = True Then
                                     ' The viewport is turned on before it is made active. An error
@@ -230,8 +230,7 @@ Class LayerGroupController
                                     ' apply to this viewport only.
                                     TALNOTIX.ThisDrawing.MSpace = True
 
-                                    Dim SwitchString As String = FrzThw
-                                    Select Case SwitchString
+                                    Select Case FrzThw
                                         Case "FRZ"
                                             ACGen.LayVpFreezeViaFilter(subLayerString)
                                         Case "THW"
@@ -252,8 +251,7 @@ Class LayerGroupController
                                 ' space, without entering a viewport.
                                 If FormLayerGroupController.AffectPaperSpace = True Then
                                     TALNOTIX.ThisDrawing.MSpace = False
-                                    Dim SwitchString As String = FrzThw
-                                    Select Case SwitchString
+                                    Select Case FrzThw
                                         Case "FRZ"
                                             ACGen.LayVpFreezeViaFilter(subLayerString)
                                         Case "THW"
@@ -270,7 +268,7 @@ Class LayerGroupController
 
                         End If
 
-                        intObjCOunt = intObjCOunt + 1
+                        intObjCount = intObjCount + 1
                         VPP = Nothing
 
                     Next PaperSpaceItem
@@ -980,17 +978,13 @@ Class LayerGroupController
 
 
         XrefCount = 0
-        Dim idcollection As New Acdb.ObjectIdCollection
-        Dim RowCount As Integer = 0
         Using doclock As Autodesk.AutoCAD.ApplicationServices.DocumentLock = TALNOTIX.acDoc.LockDocument
             For Each row As ArrayList In TALNOTIX.SsGetBlockRefsAll()
-                RowCount += 1
                 Goofed = False
                 Dim trans As Acdb.Transaction = TALNOTIX.Db.TransactionManager.StartTransaction()
 
                 Dim XrefBlrf As Acdb.BlockReference
                 Dim BlockRec As Acdb.BlockTableRecord
-                Dim BlrfODblRec As Acdb.BlockTableRecord
                 Dim blrfObjId As Acdb.ObjectId
                 Using trans
                     ' row(1) is taken as the block reference's handle and turned into an ObjectId
@@ -998,12 +992,11 @@ Class LayerGroupController
                     blrfObjId = TALNOTIX.ObjectIDFromHandle(TALNOTIX.acDoc.Database(), row(1))
                     XrefBlrf = trans.GetObject(blrfObjId, Acdb.OpenMode.ForRead)
                     BlockRec = trans.GetObject(XrefBlrf.BlockTableRecord, Acdb.OpenMode.ForRead)
-                    BlrfODblRec = trans.GetObject(XrefBlrf.BlockTableRecord, Acdb.OpenMode.ForRead)
 
                     If Not Goofed Then
 
-                        If BlrfODblRec.IsFromExternalReference = True Or BlrfODblRec.IsFromOverlayReference = True Then
-                            XrefName = BlrfODblRec.Name
+                        If BlockRec.IsFromExternalReference = True Or BlockRec.IsFromOverlayReference = True Then
+                            XrefName = BlockRec.Name
                             FLGC.XrefsInDwgList.Items.Add(XrefName)
                             XrefCount += 1
 
@@ -1466,8 +1459,7 @@ Class LayerGroupController
     ''' changes nothing.
     ''' </summary>
     Private Sub ProcessLayerCommands()
-        Dim SwitchString As String = FormLayerGroupController.GroupControlCommand
-        Select Case SwitchString
+        Select Case FormLayerGroupController.GroupControlCommand
 
             Case "OFF"
                 ' OFF and FRZ also receive StrTestArray, which holds the plain name parts of the

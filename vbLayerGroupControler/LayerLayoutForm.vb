@@ -30,8 +30,7 @@ Public Class LayerLayoutForm
 
         'the selected Index in the changeList is removed
         FormLayerGroupController.ChangeListCount = LayoutsToChangelist.Items.Count 'change the name coz i am confusing myself.
-        ' An Integer compared with Nothing is compared with 0, so an empty list exits here.
-        If FormLayerGroupController.ChangeListCount = Nothing Then
+        If FormLayerGroupController.ChangeListCount = 0 Then
             Exit Sub
         End If
         If LayoutsToChangelist.SelectedIndex = -1 Then
@@ -54,7 +53,7 @@ Public Class LayerLayoutForm
         'transfer every item in the Layout Name List to the Changelist
         Dim s As Integer = LayoutsInDWGList.Items.Count
         ' The change list was just cleared, so it ends up matching the drawing list item for item.
-        For i As Integer = 0 To s - 1 Step +1
+        For i As Integer = 0 To s - 1
             Dim Extractitem = LayoutsInDWGList.Items.Item(i)
             LayoutsToChangelist.Items.Add(Extractitem)
         Next
@@ -68,7 +67,7 @@ Public Class LayerLayoutForm
         Dim l As Integer = LayoutsToChangelist.Items.Count
         ' contains starts False, so an empty change list takes the layout picked; a name already
         ' listed, or no layout picked, is skipped.
-        For n As Integer = 0 To l - 1 Step +1
+        For n As Integer = 0 To l - 1
             Dim fetcheditem = LayoutsToChangelist.Items.Item(n)
             If LayoutToAdd = fetcheditem Then
                 contains = True
