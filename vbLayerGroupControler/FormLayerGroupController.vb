@@ -221,7 +221,7 @@ Public Class FormLayerGroupController
     End Property
     Dim j As Integer
 
-    Private Sub Form1_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub FormLayerGroupController_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
 
 
     End Sub
